@@ -13,6 +13,23 @@ Public Interface ITransActAPI_Operaciones_v400
     ''' </summary>
     ReadOnly Property Configuracion() As IConfiguracion
 
+    ''' <summary>
+    ''' The terminal link used by the next call. -1 or empty takes the value of the settings file.
+    ''' </summary>
+    Interface IConfiguracion
+        Property TipoPOS As Integer
+        Property TipoCnxPOS As Integer
+        Property EmpCod As String
+        Property TermCod As String
+        Property PDVId As String
+        Property DireccionPOS As String
+        Property PuertoPOS As Integer
+        Property SegsTimeoutPOS As Integer
+        Property ModoEmulacion As Boolean
+        Property PermiteCancelar As Integer
+        Property TrazaEncendida As Boolean
+    End Interface
+
 #Region "Funciones de Utilitarios generales de la Terminal"
 
     Function CancelarOperacion() As Boolean

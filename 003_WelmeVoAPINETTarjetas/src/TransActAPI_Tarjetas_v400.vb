@@ -1664,7 +1664,7 @@ Public Class TransActAPI_Tarjetas_v400
                 Dim GUI_GUITipo As Integer = _cfg.GUI.GUITipo
                 Dim VersionCodigo As String = Trim(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion).Replace(",", ".")
 
-                Dim objOp As New TransActOperaciones(VersionCodigo, POSTipo, GUI_GUITipo, POSTipoCnx, EmpCod, TermCod, PDVId, POSDireccionIP, POSPuerto, POSSegsTimeout, ModoEmulacion, GUIPermiteCancelar)
+                Dim objOp As New TransActOperaciones(VersionCodigo, POSTipo, POSTipoCnx, EmpCod, TermCod, PDVId, POSDireccionIP, POSPuerto, POSSegsTimeout, ModoEmulacion, GUIPermiteCancelar)
                 objOp.CancelarOperacion()
             Catch ex As Exception
             End Try
@@ -3797,7 +3797,7 @@ Public Class TransActAPI_Tarjetas_v400
                 Dim GUI_GUITipo As Integer = _cfg.GUI.GUITipo
                 Dim VersionCodigo As String = Trim(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion).Replace(",", ".")
 
-                Dim objOp As New TransActOperaciones(VersionCodigo, POSTipo, GUI_GUITipo, POSTipoCnx, EmpCod, TermCod, PDVId, POSDireccionIP, POSPuerto, POSSegsTimeout, ModoEmulacion, GUIPermiteCancelar)
+                Dim objOp As New TransActOperaciones(VersionCodigo, POSTipo, POSTipoCnx, EmpCod, TermCod, PDVId, POSDireccionIP, POSPuerto, POSSegsTimeout, ModoEmulacion, GUIPermiteCancelar)
                 objOp.CancelarOperacion()
 
             Catch ex As Exception

@@ -260,6 +260,13 @@ Namespace Core
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Writes to the API's trace while tracing is on in the settings.
+        ''' </summary>
+        Public Shared Sub EscribirTraza(ByVal Traza As String)
+            If Configuracion.ObtenerTrazaEncendida() Then Utilidades.APILog.Instancia.GrabarLogProc(Traza)
+        End Sub
+
         Public Sub GestionarPinRSA() Implements ITarjetas.GestionarPinRSA
             Try
                 AddHandler TransAct.GetInstance().ReporteDeAvance, AddressOf evtReporteDeAvance

@@ -72,7 +72,7 @@ Namespace Core
             Dim _objCnxPOS As IConexionPOS.IConexionPOS = ConstruirCnxPOS(TipoCnxPOS, TipoImpresion, ModoImpresion) 'acepta un valor de tipo impresion
             ' FORTE is the only POS type that builds. Any other value throws after the
             ' concentrator object has already been replaced.
-            If TipoPOS = IPOS.IPOS.TipoPOS.TIPO_POS_FORTE Then
+            If TipoPOS = IPOS.IPOS.TipoPOS.TIPO_POS_FPOS Then
                 Return New FPOS.FPOS(_objCnxPOS, EmpCod, TermCod, DireccionPOS, PuertoPOS, SegsTimeoutPOS, TrazaEncendida, PermiteCancelar)
             Else
                 Throw New Exception("Tipo de POS " & TipoPOS & " no soportado! - Verifique la configuración.".ToUpper)

@@ -137,7 +137,7 @@ Namespace Core
                 ' connection object has already been created.
                 Select Case TipoPOS
 
-                    Case IPOS.IPOS.tipoPOS.TIPO_POS_FISICO
+                    Case IPOS.IPOS.TipoPOS.TIPO_POS_FPOS
                         Return New FPOS.FPOS(CnxPos, EmpCod, TermCod, DireccionPOS, PuertoPOS, SegsTimeoutPOS, TrazaEncendida, PermiteCancelar)
 
                     Case Else

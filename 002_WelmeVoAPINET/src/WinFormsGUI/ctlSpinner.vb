@@ -45,7 +45,7 @@ Public Class ctlSpinner
         dgvMultiSelectAbajo.Columns(1).Width = dgvMultiSelectAbajo.Width
         dgvMultiSelectAbajo.Columns(0).Visible = False
 
-        SetearTextoSelccionado(dtDatos(0).Item(1), txtItemSelect)
+        SetearTextoSelccionado(dtDatos.Rows(0).Item(1), txtItemSelect)
 
         Me.ValorPorDefecto = ValorPorDefecto
         Me.SoloLectura = SoloLectura
@@ -169,7 +169,7 @@ Public Class ctlSpinner
             For i = 0 To listaDatos.Rows.Count - 1
                 ' If several rows share the key, the last one wins; with no match the first row
                 ' stays selected.
-                If listaDatos(i)(0) = Trim(ValorPorDefecto) Then
+                If listaDatos.Rows(i)(0) = Trim(ValorPorDefecto) Then
                     Me.dgvMultiSelectAbajo.ClearSelection()
                     Me.dgvMultiSelectAbajo.CurrentCell = Nothing
                     Me.dgvMultiSelectAbajo.CurrentCell = Me.dgvMultiSelectAbajo.Rows(i).Cells(1)
