@@ -104,8 +104,9 @@ Namespace Core
             Dim ret As Integer = 2986
             Try
                 ' Reads only the current user's variable, not the process or machine one. Val
-                ' keeps the leading digits, so "3000x" gives 3000.
-                ret = Val(Environment.GetEnvironmentVariable(VARIABLE_ENTORNO_PUERTODINAMICO_BRIDGE, EnvironmentVariableTarget.User))
+                ' keeps the leading digits, so "3000x" gives 3000; an unset variable keeps 2986.
+                Dim PuertoTCPDinamico As String = Environment.GetEnvironmentVariable(VARIABLE_ENTORNO_PUERTODINAMICO_BRIDGE, EnvironmentVariableTarget.User)
+                If Trim(PuertoTCPDinamico) <> "" Then ret = Val(PuertoTCPDinamico)
             Catch ex As Exception
             End Try
             Return ret

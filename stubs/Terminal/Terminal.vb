@@ -1,0 +1,46 @@
+' STAND-IN: the payment terminal (PIN pad) that this machine lacks; not part of the product.
+' It answers the API's requests as ../../shared/terminal-protocol.md describes them, from the
+' request and from its own state. Each group of commands lives in a file of its own (Partial).
+Imports System.Threading
+Imports WelmeVo.API.NET.FPOS
+
+Partial Public Class Terminal
+    Public Property VersionSO As String = "SO-STANDIN-1.0"
+    Public Property VersionApp As String = "1.00"
+    Public Property NroSerie As String = "STANDIN0001"
+    Public Property Modelo As String = "STANDIN"
+
+    ''' <summary>
+    ''' Set by CANRQC; a request that waits for the customer ends with CANRSP when it is set.
+    ''' </summary>
+    Protected ReadOnly _Cancelacion As New ManualResetEvent(False)
+
+    ''' <summary>
+    ''' What the terminal shows and where the customer types: by default the console.
+    ''' </summary>
+    Public Property Pantalla As IO.TextWriter = Console.Out
+    Public Property Teclado As IO.TextReader = Console.In
+
+    ''' <summary>
+    ''' Answers one request (uncompressed, or "X" + zlib as the API compresses it).
+    ''' </summary>
+    Public Function Responder(ByVal Mensaje As String) As String
+        If Mensaje.StartsWith("X") Then Mensaje = New StringCompressor().DescomprimirTextoZLib(Mensaje.Substring(1))
+        Dim Solicitud As New Trama(Mensaje)
+        Try
+            Select Case Solicitud.Comando
+                Case "APIRQC"
+                    Return Trama.Armar("APIRSP", "CODRESP", 0, "MSGRESP", "LISTO")
+                Case "VERRQC"
+                    Return Trama.Armar("VERRSP", "VSO", VersionSO, "VAPP", VersionApp, "SN", NroSerie, "DISMOD", Modelo)
+                Case "CANRQC"
+                    _Cancelacion.Set()
+                    Return Trama.Armar("CANRSP")
+                Case Else
+                    Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
+            End Select
+        Catch ex As Exception
+            Return Trama.ArmarError(2, ex.Message)
+        End Try
+    End Function
+End Class
