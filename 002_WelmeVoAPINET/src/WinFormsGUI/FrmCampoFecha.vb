@@ -79,8 +79,8 @@ Public Class FrmCampoFecha
             Call Cancelar()
         Else
             ' Ignores the key when the form is read-only, when it is not a digit, or when strFecha
-            ' has reached WFCampoLargoMax.
-            If objSolicitud.SoloLectura Or Not IsNumeric(e.KeyChar) Or objSolicitud.WFCampoLargoMax = strFecha.Length Then Return
+            ' has reached WFCampoLargoMax with no default shown (a default the key replaces).
+            If objSolicitud.SoloLectura Or Not IsNumeric(e.KeyChar) Or (Not MostrandoValorPorDefecto And objSolicitud.WFCampoLargoMax = strFecha.Length) Then Return
             ' The first typed digit replaces the whole default value instead of appending to it.
             If MostrandoValorPorDefecto Then
                 limpiarFecha()

@@ -88,10 +88,11 @@ Public Class FrmCampoNumerico
         Else
 
             ' The key is ignored when the field is read-only, the key is not a digit, or the
-            ' length has reached WFCampoLargoMax. A maximum of 0 means no limit.
+            ' length has reached WFCampoLargoMax with no default shown (a default the key
+            ' replaces). A maximum of 0 means no limit.
             If objSolicitud.SoloLectura _
                 Or Not IsNumeric(e.KeyChar) _
-                Or (objSolicitud.WFCampoLargoMax > 0 AndAlso
+                Or (objSolicitud.WFCampoLargoMax > 0 AndAlso Not MostrandoValorPorDefecto AndAlso
                     objSolicitud.WFCampoLargoMax = strNumero.Length) Then Exit Sub
 
 
