@@ -1,15 +1,17 @@
 ' STAND-IN: starts the terminal stand-in (not part of the product).
 Module Program
     ''' <summary>
-    ''' mono Terminal.exe [--puerto N]: listens on 127.0.0.1, by default on the bridge port 2986
-    ''' that a POS port of 0 selects, until the process is stopped.
+    ''' mono Terminal.exe [--puerto N] [--cedula FILE]: listens on 127.0.0.1, by default on the
+    ''' bridge port 2986 that a POS port of 0 selects, until the process is stopped; FILE is an
+    ''' identity card inserted in its reader (see CedulaEjemplo.txt).
     ''' </summary>
     Sub Main(ByVal Argumentos() As String)
         Dim Puerto As Integer = 2986
+        Dim Terminal As New Terminal()
         For i As Integer = 0 To Argumentos.Length - 2
             If Argumentos(i) = "--puerto" Then Puerto = CInt(Argumentos(i + 1))
+            If Argumentos(i) = "--cedula" Then Terminal.InsertarCedula(Argumentos(i + 1))
         Next
-        Dim Terminal As New Terminal()
         Dim Servidor As New ServidorTCP(Puerto, AddressOf Terminal.Responder)
         Servidor.Iniciar()
         Console.Error.WriteLine("TERMINAL STAND-IN ESCUCHANDO EN 127.0.0.1:" & Servidor.Puerto)

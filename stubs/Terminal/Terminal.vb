@@ -36,6 +36,22 @@ Partial Public Class Terminal
                 Case "CANRQC"
                     _Cancelacion.Set()
                     Return Trama.Armar("CANRSP")
+                Case "CDBRQC"
+                    Return Trama.Armar("CDBRSP", "DATO", DatoCedula("DATOSBIOGRAFICOS"))
+                Case "CMRRQC"
+                    Return Trama.Armar("CMRRSP", "DATO", DatoCedula("MRZ"))
+                Case "CNDRQC"
+                    Return Trama.Armar("CNDRSP", "DATO", DatoCedula("NRODOC"))
+                Case "CLIRQC"
+                    Return LiberarCedula()
+                Case "CCTRQC"
+                    Return ParteCedula("CCTRSP", "CERTIFICADO", Solicitud)
+                Case "CLFRQC"
+                    Return ParteCedula("CLFRSP", "FOTO", Solicitud)
+                Case "CFHRQC"
+                    Return FirmarHashCedula(Solicitud)
+                Case "CMCRQC"
+                    Return CompararMinuciasCedula(Solicitud)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select
