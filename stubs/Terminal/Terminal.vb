@@ -36,6 +36,8 @@ Partial Public Class Terminal
                 Case "CANRQC"
                     _Cancelacion.Set()
                     Return Trama.Armar("CANRSP")
+                Case "STMRQC"
+                    Return ResponderSTM(Solicitud)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select
