@@ -52,6 +52,8 @@ Partial Public Class Terminal
                     Return FirmarHashCedula(Solicitud)
                 Case "CMCRQC"
                     Return CompararMinuciasCedula(Solicitud)
+                Case "STMRQC"
+                    Return ResponderSTM(Solicitud)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select
