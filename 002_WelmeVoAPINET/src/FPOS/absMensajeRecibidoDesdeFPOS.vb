@@ -424,7 +424,7 @@ Namespace FPOS
 #End Region
 
 #Region "Funciones del responder"
-        Protected Sub CargarTransaccionByXML(ByVal objTrn As ITransaccion, ByVal XML As String, ByVal RootName As String)
+        Friend Shared Sub CargarTransaccionByXML(ByVal objTrn As ITransaccion, ByVal XML As String, ByVal RootName As String)
             Dim objXML As New System.Xml.XmlDocument
             ' The text is trimmed because XmlDocument.Load rejects whitespace before an XML
             ' declaration. Malformed XML throws an XmlException.
@@ -444,7 +444,7 @@ Namespace FPOS
         ''' it, and COLECCION elements become child transactions. Elements with no child nodes are
         ''' skipped, including empty VALOR elements.
         ''' </summary>
-        Private Sub CargarValoresDeXMLRespuesta(ByVal objTrn As ITransaccion, ByVal Padre As String, ByVal elemList As System.Xml.XmlNodeList)
+        Private Shared Sub CargarValoresDeXMLRespuesta(ByVal objTrn As ITransaccion, ByVal Padre As String, ByVal elemList As System.Xml.XmlNodeList)
             Dim i As Integer
             For i = 0 To elemList.Count - 1
                 If elemList(i).HasChildNodes Then
@@ -470,7 +470,7 @@ Namespace FPOS
             Next
         End Sub
 
-        Private Function ObtenerValorXML(ByVal xmlNode As System.Xml.XmlNode) As String
+        Private Shared Function ObtenerValorXML(ByVal xmlNode As System.Xml.XmlNode) As String
             If xmlNode.Name = VALOR_CAMPO Then
                 Return xmlNode.InnerText
             Else
