@@ -36,6 +36,18 @@ Partial Public Class Terminal
                 Case "CANRQC"
                     _Cancelacion.Set()
                     Return Trama.Armar("CANRSP")
+                Case "INARQC"
+                    Return PedirAlfanumerico(Solicitud)
+                Case "INNRQC"
+                    Return PedirNumero(Solicitud)
+                Case "INFRQC"
+                    Return PedirFecha(Solicitud)
+                Case "INCRQC"
+                    Return PedirConfirmacion(Solicitud)
+                Case "INERQC"
+                    Return PedirEncuesta(Solicitud)
+                Case "BANRQC"
+                    Return LeerBanda(Solicitud)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select
