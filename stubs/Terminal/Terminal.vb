@@ -27,6 +27,7 @@ Partial Public Class Terminal
     Public Function Responder(ByVal Mensaje As String) As String
         If Mensaje.StartsWith("X") Then Mensaje = New StringCompressor().DescomprimirTextoZLib(Mensaje.Substring(1))
         Dim Solicitud As New Trama(Mensaje)
+        If Reiniciando Then Return Trama.ArmarError(2, "TERMINAL REINICIANDO")
         Try
             Select Case Solicitud.Comando
                 Case "APIRQC"
@@ -35,7 +36,18 @@ Partial Public Class Terminal
                     Return Trama.Armar("VERRSP", "VSO", VersionSO, "VAPP", VersionApp, "SN", NroSerie, "DISMOD", Modelo)
                 Case "CANRQC"
                     _Cancelacion.Set()
+                    Pantalla.WriteLine("OPERACION CANCELADA")
                     Return Trama.Armar("CANRSP")
+                Case "REBRQC"
+                    Return Reiniciar()
+                Case "UPFRQC"
+                    Return InstalarPaquete(Solicitud)
+                Case "DWIRQC"
+                    Return RecibirParteImagen(Solicitud)
+                Case "BRGRQC"
+                    Return ActivarBridge()
+                Case "BVERQC"
+                    Return InformarVersionBridge()
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select

@@ -71,7 +71,7 @@ Namespace CnxPOSTCPDirecto
             Dim Limite As DateTime = If(_SegundosTimeout > 0, DateTime.Now.AddSeconds(_SegundosTimeout), DateTime.MaxValue)
 
             Using Cliente As New TcpClient()
-                If Not Cliente.ConnectAsync(_IP, _Puerto).Wait(MilisegundosHasta(Limite)) Then
+                If Not Terminada(Cliente.ConnectAsync(_IP, _Puerto), Limite) Then
                     Throw New TimeoutException("TIMEOUT AL CONECTAR CON EL POS " & _IP & ":" & _Puerto)
                 End If
                 Dim Flujo As NetworkStream = Cliente.GetStream()
@@ -83,7 +83,7 @@ Namespace CnxPOSTCPDirecto
                 Dim Buffer(65535) As Byte
                 Do While Recibido.ToString().IndexOf(SEPARADOR_FIN) = -1
                     Dim Lectura = Flujo.ReadAsync(Buffer, 0, Buffer.Length)
-                    If Not Lectura.Wait(MilisegundosHasta(Limite)) Then
+                    If Not Terminada(Lectura, Limite) Then
                         Throw New TimeoutException("TIMEOUT ESPERANDO RESPUESTA DEL POS")
                     End If
                     If Lectura.Result = 0 Then Throw New Exception("EL POS CERRO LA CONEXION SIN RESPONDER")
@@ -98,6 +98,16 @@ Namespace CnxPOSTCPDirecto
         ''' </summary>
         Protected Overridable Function ArmarMensaje(ByVal strMensaje As String) As String
             Return strMensaje
+        End Function
+
+        ''' <summary>
+        ''' Waits for the task until Limite. A failed task throws its own exception (a refused
+        ''' connection its SocketException), not the AggregateException that Wait would wrap it in.
+        ''' </summary>
+        Private Shared Function Terminada(ByVal Tarea As Threading.Tasks.Task, ByVal Limite As DateTime) As Boolean
+            If Threading.Tasks.Task.WaitAny({Tarea}, MilisegundosHasta(Limite)) = -1 Then Return False
+            Tarea.GetAwaiter().GetResult()
+            Return True
         End Function
 
         Private Shared Function MilisegundosHasta(ByVal Limite As DateTime) As Integer
