@@ -66,6 +66,10 @@ Partial Public Class Terminal
                     Return PedirEncuesta(Solicitud)
                 Case "BANRQC"
                     Return LeerBanda(Solicitud)
+                Case "RSARQC"
+                    Return GestionarPin(Solicitud)
+                Case "ATJRQC", "ATRRQC", "ACARSP", "ARARSP", "ATCRQC", "ATORQC", "ARVRQC", "ACRRQC", "ACORQC", "PRRRQC", "AMSRQC", "PRNRSP"
+                    Return _Emulador.EnviarDatosAlPOS(Mensaje)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select

@@ -102,7 +102,7 @@ Public Class IngresoDatosTests
     ''' <summary>
     ''' A keypad nobody types on: ReadLine tells that it started and waits until the test ends.
     ''' </summary>
-    Private Class TecladoSinTeclas
+    Friend Class TecladoSinTeclas
         Inherits IO.TextReader
 
         Public ReadOnly Leyendo As New Threading.ManualResetEvent(False)

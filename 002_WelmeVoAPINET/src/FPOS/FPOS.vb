@@ -294,6 +294,8 @@ Public Class FPOS
             ' Mensajes finales del POS con ERRORES a las Integradoras
             Case absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaError
                 Me.ProcesarRespuestaError(objMensajeRecibidoDesdeFPOS)
+            Case absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaOPCancelar
+                Throw New PosException("OPERACION CANCELADA", 1)
             Case absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaPing
                 Me.ProcesarRespuestaPing(objTrn, objMensajeRecibidoDesdeFPOS)
             Case absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaGestionPINRSA
