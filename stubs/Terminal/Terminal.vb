@@ -78,6 +78,10 @@ Partial Public Class Terminal
                     Return ActivarBridge()
                 Case "BVERQC"
                     Return InformarVersionBridge()
+                Case "RSARQC"
+                    Return GestionarPin(Solicitud)
+                Case "ATJRQC", "ATRRQC", "ACARSP", "ARARSP", "ATCRQC", "ATORQC", "ARVRQC", "ACRRQC", "ACORQC", "PRRRQC", "AMSRQC", "PRNRSP"
+                    Return _Emulador.EnviarDatosAlPOS(Mensaje)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select
