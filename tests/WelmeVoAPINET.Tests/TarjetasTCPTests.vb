@@ -97,4 +97,11 @@ Public Class TarjetasTCPTests
             Assert.Equal({"421300******6413", "DEB", "6413"}, {.TarjetaNro, .TarjetaTipo, .TarjetaUlt4})
         End With
     End Sub
+
+    <Fact>
+    Public Sub DispositivoReiniciarEsperaAQueElTerminalVuelva()
+        Assert.True(_Api.Transaccion.DispositivoReiniciar(), _Api.Transaccion.Respuesta.MsgRespuesta)
+        ' The terminal restarted and answers again.
+        Assert.True(_Api.Transaccion.DispositivoEstado())
+    End Sub
 End Class
