@@ -71,43 +71,61 @@ Namespace CnxPOSTCPDirecto
             Dim Limite As DateTime = If(_SegundosTimeout > 0, DateTime.Now.AddSeconds(_SegundosTimeout), DateTime.MaxValue)
 
             Using Cliente As New TcpClient()
-                If Not Terminada(Cliente.ConnectAsync(_IP, _Puerto), Limite) Then
-                    Throw New TimeoutException("TIMEOUT AL CONECTAR CON EL POS " & _IP & ":" & _Puerto)
-                End If
+                Conectar(Cliente, Limite)
                 Dim Flujo As NetworkStream = Cliente.GetStream()
                 Dim Datos() As Byte = Codificacion.GetBytes(Formateador.ParsingDatosAEnviar(ArmarMensaje(strMensaje)))
                 Flujo.Write(Datos, 0, Datos.Length)
 
                 ' Reads until the end separator arrives, then unframes the whole reply at once.
+                ' Blocking reads with a timeout need no pool thread, which Mono may be slow to
+                ' give while other work holds its threads.
                 Dim Recibido As New StringBuilder()
                 Dim Buffer(65535) As Byte
                 Do While Recibido.ToString().IndexOf(SEPARADOR_FIN) = -1
-                    Dim Lectura = Flujo.ReadAsync(Buffer, 0, Buffer.Length)
-                    If Not Terminada(Lectura, Limite) Then
+                    Dim Espera As Integer = MilisegundosHasta(Limite)
+                    If Espera = 0 Then Throw New TimeoutException("TIMEOUT ESPERANDO RESPUESTA DEL POS")
+                    Flujo.ReadTimeout = Espera
+                    Dim Leidos As Integer
+                    Try
+                        Leidos = Flujo.Read(Buffer, 0, Buffer.Length)
+                    Catch ex As IO.IOException When TypeOf ex.InnerException Is SocketException AndAlso
+                        {SocketError.TimedOut, SocketError.WouldBlock}.Contains(CType(ex.InnerException, SocketException).SocketErrorCode)
+                        ' Mono reports an expired receive timeout as WouldBlock.
                         Throw New TimeoutException("TIMEOUT ESPERANDO RESPUESTA DEL POS")
-                    End If
-                    If Lectura.Result = 0 Then Throw New Exception("EL POS CERRO LA CONEXION SIN RESPONDER")
-                    Recibido.Append(Codificacion.GetString(Buffer, 0, Lectura.Result))
+                    End Try
+                    If Leidos = 0 Then Throw New Exception("EL POS CERRO LA CONEXION SIN RESPONDER")
+                    Recibido.Append(Codificacion.GetString(Buffer, 0, Leidos))
                 Loop
                 Return Formateador.UnParsingDatosRecibidos(Recibido.ToString())(0)
             End Using
         End Function
 
         ''' <summary>
+        ''' Connects on a thread of its own, waiting for it until Limite; a refused connection
+        ''' throws its own SocketException.
+        ''' </summary>
+        Private Sub Conectar(ByVal Cliente As TcpClient, ByVal Limite As DateTime)
+            Dim Fallo As Exception = Nothing
+            Dim Conexion As New Threading.Thread(Sub()
+                                                     Try
+                                                         Cliente.Connect(_IP, _Puerto)
+                                                     Catch ex As Exception
+                                                         Fallo = ex
+                                                     End Try
+                                                 End Sub) With {.IsBackground = True}
+            Conexion.Start()
+            If Not Conexion.Join(MilisegundosHasta(Limite)) Then
+                Cliente.Close()
+                Throw New TimeoutException("TIMEOUT AL CONECTAR CON EL POS " & _IP & ":" & _Puerto)
+            End If
+            If Fallo IsNot Nothing Then Throw Fallo
+        End Sub
+
+        ''' <summary>
         ''' What travels to the terminal; the bridge connection adds the terminal's address.
         ''' </summary>
         Protected Overridable Function ArmarMensaje(ByVal strMensaje As String) As String
             Return strMensaje
-        End Function
-
-        ''' <summary>
-        ''' Waits for the task until Limite. A failed task throws its own exception (a refused
-        ''' connection its SocketException), not the AggregateException that Wait would wrap it in.
-        ''' </summary>
-        Private Shared Function Terminada(ByVal Tarea As Threading.Tasks.Task, ByVal Limite As DateTime) As Boolean
-            If Threading.Tasks.Task.WaitAny({Tarea}, MilisegundosHasta(Limite)) = -1 Then Return False
-            Tarea.GetAwaiter().GetResult()
-            Return True
         End Function
 
         Private Shared Function MilisegundosHasta(ByVal Limite As DateTime) As Integer
