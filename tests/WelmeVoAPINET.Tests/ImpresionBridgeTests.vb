@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
+Imports WelmeVo.API.NET
 Imports WelmeVo.API.NET.FPOS
 Imports WelmeVo.API.NET.ImpresionBridge
 
@@ -29,15 +30,45 @@ Public Class ImpresionBridgeTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The product's terminal emulator, noting each message the program sends it.
+    ''' </summary>
+    Private Class EmuladorQueAnota
+        Inherits CnxPOSEmulacion.CnxModoEmulacion
+        Implements IConexionPOS.IConexionPOS
+
+        Public ReadOnly Enviados As New List(Of String)
+
+        Public Sub New()
+            MyBase.New(0, 1)
+        End Sub
+
+        Public Shadows Function EnviarDatosAlPOS(ByVal strMensaje As String) As String Implements IConexionPOS.IConexionPOS.EnviarDatosAlPOS
+            Enviados.Add(strMensaje)
+            Return MyBase.EnviarDatosAlPOS(strMensaje)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The print result is shown only to the terminal, in its PRNRSP: the emulator goes on with the
+    ''' confirmation whatever it says, so the facade reports nothing of it.
+    ''' </summary>
     <Fact>
-    Public Sub ImprimirConElBridgeCaidoDevuelveResultadoFalseYElMotivo()
+    Public Sub ConElBridgeCaidoElTerminalRecibeResultadoFalseYElMotivo()
         Dim Escucha As New TcpListener(IPAddress.Loopback, 0)
         Escucha.Start()
         Dim Puerto As Integer = CType(Escucha.LocalEndpoint, IPEndPoint).Port
         Escucha.Stop()
-        Dim Doc As New DocumentoImpresionFPOS With {.NomImpresora = "TICKETS", .Copias = 1, .DisVoucher = "VOUCHER"}
-        Call New ImpresionConBridge("127.0.0.1", Puerto, 5).Imprimir(Doc)
-        Assert.False(Doc.Resultado)
-        Assert.Contains("127.0.0.1:" & Puerto, Doc.MsgResultado)
+        Dim Emulador As New EmuladorQueAnota()
+        Dim Pos As IPOS.IPOS = New FPOS.FPOS(Emulador, "EMP1", "T0001", "", 0, 5, False, 0)
+        AddHandler Pos.Imprimir, AddressOf New ImpresionConBridge("127.0.0.1", Puerto, 5).Imprimir
+        Dim Trn As New Core.Transaccion()
+        Trn.SetearValorCampo("APIVER", 4007, False, "NUM")
+        Trn.SetearValorCampo("EMPCOD", "EMP1", False, "ALN")
+        Trn.SetearValorCampo("TRNID", 995505647L, False, "NUM")
+        Pos.TarjetasConfirmarTransaccion(Trn)
+        Dim Respuesta As String = Emulador.Enviados.Single(Function(m) m.Contains("PRNRSP"))
+        Assert.Contains("<CAMPO>CODRESP<VALOR>1<FS>", Respuesta)
+        Assert.Contains("NO SE PUDO IMPRIMIR EN 127.0.0.1:" & Puerto, Respuesta)
     End Sub
 End Class
