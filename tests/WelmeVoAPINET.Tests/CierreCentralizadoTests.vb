@@ -88,3 +88,12 @@ Public Class ConcentradorLocal
         _Host.Close()
     End Sub
 End Class
+
+''' <summary>
+''' The card facade tests share the process-wide TransAct. They run one at a time, after the
+''' others: under Mono the concentrator's WCF threads and the facade's waits hold up the thread
+''' pool, and the terminal connections of the tests beside them (2 s pings) would time out.
+''' </summary>
+<CollectionDefinition("Tarjetas", DisableParallelization:=True)>
+Public Class ColeccionTarjetas
+End Class
