@@ -3409,8 +3409,8 @@ Public Class TransActAPI_Tarjetas_v400
             Resp._RespPlanMontoCashbackAnulacion = DecretoLeyCierre.GetCampo_Long("PLANMONTOCASHBACKANULACION")
             Resp._RespPlanMontoDecretoLeyAnulacion = DecretoLeyCierre.GetCampo_Long("PLANMONTODECRETOLEYANULACION")
 
-            Resp._RespPlanCantReversoAnulacion = DecretoLeyCierre.GetCampo_Integer("CANTREVERSOANULACION")
-            Resp._RespPlanMontoReversoAnulacion = DecretoLeyCierre.GetCampo_Long("MONTOREVERSOANULACION")
+            Resp._RespPlanCantReversoAnulacion = DecretoLeyCierre.GetCampo_Integer("PLANCANTREVERSOANULACION")
+            Resp._RespPlanMontoReversoAnulacion = DecretoLeyCierre.GetCampo_Long("PLANMONTOREVERSOANULACION")
             Resp._RespPlanMontoPropinaReversoAnulacion = DecretoLeyCierre.GetCampo_Long("PLANMONTOPROPINAREVERSOANULACION")
             Resp._RespPlanMontoCashbackReversoAnulacion = DecretoLeyCierre.GetCampo_Long("PLANMONTOCASHBACKREVERSOANULACION")
             Resp._RespPlanMontoDecretoLeyReversoAnulacion = DecretoLeyCierre.GetCampo_Long("PLANMONTODECRETOLEYREVERSOANULACION")
