@@ -3,6 +3,8 @@ Imports System.Windows.Forms
 Imports WelmeVo.API.NET.FPOS
 Imports WelmeVo.API.NET.WinFormsGUI
 
+' Shows forms: in the collection of the tests that do (see TarjetasEmulacionTests).
+<Collection("Tarjetas")>
 Public Class GUIControllerTests
 
     ''' <summary>
@@ -26,7 +28,7 @@ Public Class GUIControllerTests
     ''' Keys reach the form as KeyPress events. SendKeys sends to the active window that a window
     ''' manager names, and Xvfb alone has none.
     ''' </summary>
-    Private Shared Sub Teclear(Destino As Control, Texto As String)
+    Friend Shared Sub Teclear(Destino As Control, Texto As String)
         Dim OnKeyPress As MethodInfo = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
         For Each Tecla As Char In Texto
             OnKeyPress.Invoke(Destino, New Object() {New KeyPressEventArgs(Tecla)})
@@ -34,29 +36,39 @@ Public Class GUIControllerTests
     End Sub
 
     ''' <summary>
-    ''' Asks through GUIController. PedirCampo blocks in ShowDialog, whose message loop runs this
-    ''' timer: once the dialog of type T shows, Accion answers it. A dialog still open five seconds
-    ''' on is closed, so the test fails instead of hanging.
+    ''' Runs Trabajo on this thread. Each field dialog it opens blocks in ShowDialog, whose message
+    ''' loop runs this timer: the next of Respuestas answers it. Returns the dialogs answered, in
+    ''' order. A dialog still open five seconds after its answer is closed, so the test fails
+    ''' instead of hanging, and that failure is thrown once Trabajo returns.
     ''' </summary>
-    Private Shared Sub Pedir(Of T As Form)(Pedido As SolicitudCampoEnApiFPOS, Accion As Action(Of T))
+    Friend Shared Function Contestar(Trabajo As Action, ParamArray Respuestas() As Action(Of Form)) As List(Of Form)
+        Dim Contestados As New List(Of Form)
+        Dim Abandonado As Form = Nothing
         Using Reloj As New Timer With {.Interval = 50}
             Dim Vueltas As Integer = 0
-            Dim Respondido As Boolean = False
             AddHandler Reloj.Tick,
                 Sub()
                     Vueltas += 1
-                    Dim Dialogo As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso Not f.InvokeRequired)
+                    Dim Dialogo As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired)
                     If Dialogo Is Nothing Then Return
-                    If Not Respondido Then
-                        Respondido = True
-                        Accion(Dialogo)
+                    If Not Contestados.Contains(Dialogo) AndAlso Contestados.Count < Respuestas.Length Then
+                        Contestados.Add(Dialogo)
+                        Vueltas = 0
+                        Respuestas(Contestados.Count - 1)(Dialogo)
                     ElseIf Vueltas > 100 Then
+                        Abandonado = Dialogo
                         Dialogo.Close()
                     End If
                 End Sub
             Reloj.Start()
-            Call New GUIController(False, False).PedirCampo(Pedido)
+            Trabajo()
         End Using
+        If Abandonado IsNot Nothing Then Throw New Exception(Abandonado.GetType().Name & " quedó abierto sin respuesta")
+        Return Contestados
+    End Function
+
+    Private Shared Sub Pedir(Of T As Form)(Pedido As SolicitudCampoEnApiFPOS, Accion As Action(Of T))
+        Contestar(Sub() Call New GUIController(False, False).PedirCampo(Pedido), Sub(f) Accion(DirectCast(f, T)))
     End Sub
 
     <Fact>

@@ -1,6 +1,8 @@
 Imports WelmeVo.API.NET.FPOS
 Imports WelmeVo.API.NET.WinFormsGUI
 
+' Shows forms: in the collection of the tests that do (see TarjetasEmulacionTests).
+<Collection("Tarjetas")>
 Public Class RecursosTests
 
     <Fact>
