@@ -1354,7 +1354,7 @@ Public Class TransActAPI_Operaciones_v400
             RegistrarError(ex.Codigo, ex.Message)
             Return False
         Catch ex As Exception
-            RegistrarError(1, ex.Message)
+            RegistrarError(ex.Message)
             Return False
         Finally
             ActualizarTmstUltimaLlamada()

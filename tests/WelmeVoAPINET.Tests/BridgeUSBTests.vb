@@ -32,5 +32,8 @@ Public Class BridgeUSBTests
         Assert.False(_Cnx.Api.GetVersiones(vSO, vApp, SN, Dispositivo))
         Assert.Equal(2, _Cnx.Api.CodigoError())
         Assert.Equal(Environment.NewLine & "TERMINAL EMP9/T0001 NO CONECTADO AL BRIDGE", _Cnx.Api.MensajeError())
+        Dim Version As String = ""
+        Assert.False(_Cnx.Api.GetVersionBridge(Version))
+        Assert.Equal(Environment.NewLine & "TERMINAL EMP9/T0001 NO CONECTADO AL BRIDGE", _Cnx.Api.MensajeError())
     End Sub
 End Class

@@ -10,6 +10,10 @@ Public Class ConexionPOSTests
             Assert.False(Cnx.Api.ActivarBridge())
             Assert.Equal(2, Cnx.Api.CodigoError())
             Assert.Equal(New System.Net.Sockets.SocketException(CInt(System.Net.Sockets.SocketError.ConnectionRefused)).Message, Cnx.Api.MensajeError())
+            ' A data entry reports the same failure with the same code, not as a cancel.
+            Dim Numero As String = ""
+            Assert.False(Cnx.Api.PedirNumero("DOCUMENTO", "", 5, 1, 8, Numero))
+            Assert.Equal(2, Cnx.Api.CodigoError())
         End Using
     End Sub
 

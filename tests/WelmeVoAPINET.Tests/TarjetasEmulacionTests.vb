@@ -68,8 +68,8 @@ Public Class TarjetasEmulacionTests
         Dim Trn = Tarjetas().Transaccion
         Dim Avances As New List(Of String)
         AddHandler Trn.ReporteDeAvance, Sub(m) Avances.Add(m)
-        Dim Dialogos = GUIControllerTests.Contestar(
-            Sub() Trn.ProcesarTransaccion(),
+        Dim Titulos As New List(Of String)
+        Dim Respuestas As Action(Of Form)() = {
             Tecleando("12345"),
             Tecleando("S"),
             Sub(f)
@@ -79,9 +79,16 @@ Public Class TarjetasEmulacionTests
             End Sub,
             Tecleando("ANA LOPEZ"),
             Tecleando("1230"),
-            Tecleando("91234567"))
+            Tecleando("91234567")}
+        Dim Dialogos = GUIControllerTests.Contestar(Sub() Trn.ProcesarTransaccion(),
+                                                    Respuestas.Select(Function(Responder) New Action(Of Form)(
+                                                        Sub(f)
+                                                            Titulos.Add(f.Controls.Find("lblTitulo", True).Single().Text)
+                                                            Responder(f)
+                                                        End Sub)).ToArray())
         Assert.Equal({GetType(FrmCampoMonto), GetType(FrmCampoBoolean), GetType(FrmCampoMultiSelect), GetType(FrmCampoAlfaNumerico), GetType(FrmCampoFecha), GetType(FrmCampoNumerico)},
                      Dialogos.Select(Function(f) f.GetType()))
+        Assert.Equal({"MONTO", "CONS. FINAL", "CANT. CUOTAS", "TITULAR", "VENCIMIENTO", "N° CELULAR"}, Titulos)
         Assert.Equal({"SOLICITANDO CVC EN EL POS", "SOLICITANDO PIN EN EL POS", "#FIN#"}, Avances)
         With Trn.Respuesta
             Assert.True(.Aprobada, .MsgRespuesta)

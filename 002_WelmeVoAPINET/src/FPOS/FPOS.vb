@@ -688,8 +688,8 @@ Public Class FPOS
 
         Dim strResp As String = Me.EnviarDatosAlPOS(False, objMensaje)
         Dim objMensajeRecibido As absMensajeRecibidoDesdeFPOS = absMensajeRecibidoDesdeFPOS.ConstruirMensajeRecibido(strResp)
+        Me.ValidarErrorDeOperaciones(objMensajeRecibido, absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaOPVersionBridge)
         Dim mensResp As MensajeRespOpVersionBridgeFPOS = objMensajeRecibido
-        Me.ValidarErrorDeOperaciones(mensResp, absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaOPVersionBridge)
 
         Version = mensResp.GetVersionBridge()
 
