@@ -43,8 +43,9 @@ Module Program
             With .DatosTransaccion
                 Console.WriteLine("Monto " & Format(.Monto / 100, "0.00") & " " & .MonedaISO & " en " & .Cuotas & " cuotas, tarjeta " & .TarjetaNro & ", titular " & .Extendida.TarjetaTitular)
             End With
+            ' The facade splits the voucher at each CR: a line after a CR LF starts with the LF.
             For Each Linea As String In .Voucher
-                Console.WriteLine("| " & Linea)
+                Console.WriteLine("| " & Linea.TrimStart(CChar(vbLf)))
             Next
         End With
     End Sub

@@ -5,7 +5,7 @@ Module Program
     ''' 127.0.0.1, by default on the bridge port 2986 that a POS port of 0 selects, until the
     ''' process is stopped; FILE is an identity card inserted in its reader (see
     ''' CedulaEjemplo.txt); --tarjeta lays a contactless card with that number and balance on the
-    ''' antenna.
+    ''' antenna, the card that the card jobs read.
     ''' </summary>
     Sub Main(ByVal Argumentos() As String)
         Dim Puerto As Integer = 2986

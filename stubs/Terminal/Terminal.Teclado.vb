@@ -52,12 +52,20 @@ Partial Public Class Terminal
     Private Function LeerBanda(ByVal Solicitud As Trama) As String
         Return Atender(Solicitud, "DESLICE LA TARJETA %PISTA1?;PISTA2?;PISTA3?", "SECS",
                        Function(Linea)
-                           Dim Pistas As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(Linea, "^(?:%([^?]*)\?)?(?:;([^?]*)\?)?(?:;([^?]*)\?)?$")
-                           If Not Pistas.Success Then Return Nothing
-                           Dim Numero As String = If(Pistas.Groups(2).Value <> "", Pistas.Groups(2).Value.Split("="c)(0), Pistas.Groups(1).Value.Split("^"c)(0).TrimStart("B"c))
-                           Return Trama.Armar("BANRSP", "DATOBANDA", Left(Numero, 6), "TRACK1", Pistas.Groups(1).Value,
-                                              "TRACK2", Pistas.Groups(2).Value, "TRACK3", Pistas.Groups(3).Value)
+                           Dim Leidas() As String = Pistas(Linea)
+                           If Leidas Is Nothing Then Return Nothing
+                           Dim Numero As String = If(Leidas(1) <> "", Leidas(1).Split("="c)(0), Leidas(0).Split("^"c)(0).TrimStart("B"c))
+                           Return Trama.Armar("BANRSP", "DATOBANDA", Left(Numero, 6), "TRACK1", Leidas(0), "TRACK2", Leidas(1), "TRACK3", Leidas(2))
                        End Function)
+    End Function
+
+    ''' <summary>
+    ''' The three tracks of a card swiped as a reader types it, or Nothing when the line is not one.
+    ''' </summary>
+    Private Shared Function Pistas(ByVal Linea As String) As String()
+        Dim Leidas As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(Linea, "^(?:%([^?]*)\?)?(?:;([^?]*)\?)?(?:;([^?]*)\?)?$")
+        If Not Leidas.Success Then Return Nothing
+        Return {Leidas.Groups(1).Value, Leidas.Groups(2).Value, Leidas.Groups(3).Value}
     End Function
 
     ''' <summary>

@@ -80,8 +80,26 @@ Partial Public Class Terminal
                     Return InformarVersionBridge()
                 Case "RSARQC"
                     Return GestionarPin(Solicitud)
-                Case "ATJRQC", "ATRRQC", "ACARSP", "ARARSP", "ATCRQC", "ATORQC", "ARVRQC", "ACRRQC", "ACORQC", "PRRRQC", "AMSRQC", "PRNRSP"
-                    Return _Emulador.EnviarDatosAlPOS(Mensaje)
+                Case "ATJRQC"
+                    Return DatosTarjeta()
+                Case "ATRRQC"
+                    Return ProcesarVenta(Solicitud)
+                Case "ACARSP", "ARARSP", "PRNRSP"
+                    Return Continuar(Solicitud)
+                Case "ATCRQC"
+                    Return ConfirmarVenta(Solicitud)
+                Case "ATORQC"
+                    Return ConsultarConfirmacion(Solicitud)
+                Case "ARVRQC"
+                    Return ReversarVenta(Solicitud)
+                Case "ACRRQC"
+                    Return ProcesarCierre()
+                Case "ACORQC"
+                    Return ConsultarCierre(Solicitud)
+                Case "PRRRQC"
+                    Return Reimprimir(Solicitud)
+                Case "AMSRQC"
+                    Return LeerTarjeta(Solicitud)
                 Case Else
                     Return Trama.ArmarError(2, "COMANDO " & Solicitud.Comando & " NO SOPORTADO")
             End Select

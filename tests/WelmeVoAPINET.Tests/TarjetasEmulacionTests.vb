@@ -41,7 +41,7 @@ Public Class TarjetasEmulacionTests
     ''' <summary>
     ''' Types Texto into the dialog and presses its accept button.
     ''' </summary>
-    Private Shared Function Tecleando(Texto As String) As Action(Of Form)
+    Friend Shared Function Tecleando(Texto As String) As Action(Of Form)
         Return Sub(f)
                    GUIControllerTests.Teclear(f, Texto)
                    DirectCast(f.Controls.Find("btnSiguiente", True).Single(), Button).PerformClick()
