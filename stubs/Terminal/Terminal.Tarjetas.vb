@@ -222,13 +222,13 @@ Partial Public Class Terminal
         Dim Datos As New Text.StringBuilder()
         For Each Moneda In Ventas.GroupBy(Function(v) Valor(v.Campos, "MONEDA"))
             Dim Totales = Moneda.GroupBy(Function(v) If(v.Reversada, "REVERSO", "") & If(v.Campos("OPERACION") = "DEVOLUCION", "DEVOLUCION", "VENTA")).
-                                 Select(Function(g) {g.Key, g.Count().ToString(), g.Sum(Function(v) CLng(Val(Valor(v.Campos, "MONTO")))).ToString()}).ToList()
+                                 Select(Function(g) {g.Key, g.Count().ToString(), g.Sum(AddressOf MontoDe).ToString()}).ToList()
             Dim Vigentes = Moneda.Where(Function(v) Not v.Reversada)
             Datos.Append("<COLECCION>").Append(CampoXML("LOTE", _Lote)).Append(CampoXML("APROBADO", "TRUE")).Append(CampoXML("CODRESPADQ", "00")).
                   Append(CampoXML("MSGRESP", "LOTE CERRADO")).Append(CampoXML("FCHHORA", DateTime.Now.ToString("yyyy-MM-dd'T'HH:mm:ss"))).Append(CampoXML("TID", TermCod)).
                   Append(String.Concat(Totales.Select(Function(t) CampoXML("CANT" & t(0), t(1)) & CampoXML("MONTO" & t(0), t(2))))).
                   Append("<PRODUCTOSCIERRE><COLECCION><MONEDASCIERRE><COLECCION>").Append(CampoXML("MONEDA", Moneda.Key)).
-                  Append(CampoXML("SUBTOTALCANTMONEDA", Vigentes.Count())).Append(CampoXML("SUBTOTALMONTOMONEDA", Vigentes.Sum(Function(v) CLng(Val(Valor(v.Campos, "MONTO")))))).
+                  Append(CampoXML("SUBTOTALCANTMONEDA", Vigentes.Count())).Append(CampoXML("SUBTOTALMONTOMONEDA", Vigentes.Sum(AddressOf MontoDe))).
                   Append("</COLECCION></MONEDASCIERRE></COLECCION></PRODUCTOSCIERRE></COLECCION>")
             Voucher.Add("MONEDA " & Moneda.Key)
             Voucher.AddRange(Totales.Select(Function(t) t(0) & ": " & t(1) & "  " & Importe(t(2))))
@@ -238,6 +238,10 @@ Partial Public Class Terminal
         _UltimoVoucher = String.Join(vbCrLf, Voucher)
         Return {_UltimoVoucher, Trama.Armar("ACORSP", "CODRESP", 0, "MSGRESP", "CIERRE FINALIZADO", "FINALIZADO", "TRUE", "CCORSPXML",
                                             "<CCORSPXML>" & CampoXML("DISVOUCHER", _UltimoVoucher) & "<DATOSCIERRE>" & New StringCompressor().Compress(Datos.ToString()) & "</DATOSCIERRE></CCORSPXML>")}
+    End Function
+
+    Private Shared Function MontoDe(ByVal Emitida As Venta) As Long
+        Return CLng(Val(Valor(Emitida.Campos, "MONTO")))
     End Function
 
     ''' <summary>
