@@ -112,7 +112,7 @@ Public Interface ITransActAPI_Operaciones_v400
     ''' array, so the caller is responsible for the hex encoding.
     ''' </summary>
     Function CEDFirmaExterna(ByVal Mensaje As String, ByVal AlgoId As Byte, ByVal HashHex As String, ByRef ODato As String) As Boolean
-    Function CEDMachOnCard(ByVal CI As String, ByVal MinuciaHex As String, ByRef ODato As String) '<-- No se sabe que es en el documento de APIs
+    Function CEDMachOnCard(ByVal CI As String, ByVal MinuciaHex As String, ByRef ODato As String) As Boolean '<-- No se sabe que es en el documento de APIs
     Function CEDObtenerCertificado(ByRef ODato As String) As Boolean
     Function CEDObtenerFoto(ByRef ODato As String) As Boolean
     Function CEDLiberarCedula() As Boolean

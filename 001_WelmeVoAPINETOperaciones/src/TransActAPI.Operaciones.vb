@@ -405,11 +405,7 @@ Public Class TransActAPI_Operaciones_v400
         End Try
     End Function
 
-    ''' <summary>
-    ''' Returns Object: whatever CedulaMatchOnCard returns on success, or a boxed False on
-    ''' failure. Callers receive it untyped and have to convert it.
-    ''' </summary>
-    Public Function CEDMachOnCard(ByVal CI As String, ByVal MinuciaHex As String, ByRef ODato As String) As Object Implements ITransActAPI_Operaciones_v400.CEDMachOnCard
+    Public Function CEDMachOnCard(ByVal CI As String, ByVal MinuciaHex As String, ByRef ODato As String) As Boolean Implements ITransActAPI_Operaciones_v400.CEDMachOnCard
         Try
             ODato = ""
 

@@ -99,10 +99,9 @@ Public Interface ITransActAPI_Tarjetas_v400
             WriteOnly Property CuotasObligarIngreso As Boolean
 
             ''' <summary>
-            ''' Double keeps no leading zeros and holds at most about 15 to 16 significant digits.
-            ''' The response reports the number as a String instead.
+            ''' Text, as the response reports it, so every digit and leading zero is sent.
             ''' </summary>
-            WriteOnly Property TarjetaNro As Double
+            WriteOnly Property TarjetaNro As String
             WriteOnly Property TarjetaTitular As String
             WriteOnly Property TarjetaVencimento As String
             WriteOnly Property TarjetaControl As String

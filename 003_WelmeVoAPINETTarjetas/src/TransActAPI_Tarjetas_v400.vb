@@ -826,7 +826,7 @@ Public Class TransActAPI_Tarjetas_v400
             Friend _TarjetaDocIdentidad As String
             Friend _TarjetaDocIdentidadSeteado As Boolean
             Friend _TarjetaPedirDocIdentidad As Boolean
-            Friend _TarjetaNro As Double
+            Friend _TarjetaNro As String
             Friend _TarjetaNroSeteado As Boolean
             Friend _TarjetaTitular As String
             Friend _TarjetaTitularSeteado As Boolean
@@ -915,8 +915,8 @@ Public Class TransActAPI_Tarjetas_v400
                 End Set
             End Property
 
-            Public WriteOnly Property TarjetaNro As Double Implements ITransActAPI_Tarjetas_v400.ITransaccion.IExtendida.TarjetaNro
-                Set(value As Double)
+            Public WriteOnly Property TarjetaNro As String Implements ITransActAPI_Tarjetas_v400.ITransaccion.IExtendida.TarjetaNro
+                Set(value As String)
                     _TarjetaNro = value
                     _TarjetaNroSeteado = True
                 End Set
@@ -1307,8 +1307,8 @@ Public Class TransActAPI_Tarjetas_v400
         '   ITransActAPI_Tarjetas_v400.ITransaccion
         Public WriteOnly Property T3NroDocOriginal As String Implements ITransActAPI_Tarjetas_v400.ITransaccion.T3NroDocOriginal
             Set(value As String)
-                ' Nothing or an empty string is ignored and the previous value stays.
-                ' LimpiarTransaccion does not reset this field either.
+                ' Nothing or an empty string is ignored and the previous value stays until
+                ' LimpiarTransaccion resets it.
                 If Not String.IsNullOrEmpty(value) Then
                     _T3NroDocOriginal = value
                     _T3NroDocOriginalSeteado = True
@@ -1756,9 +1756,8 @@ Public Class TransActAPI_Tarjetas_v400
         ''' <summary>
         ''' Normalizes _Operacion in place before it is sent. The short and long forms map to one
         ''' long form: "DEV" to "DEVOLUCION", "CON" to "CONSULTASALDO", "DEP" to "DEPOSITO", "RET"
-        ''' to "RETIRO", and "CAMBIOPIN" or "ASIGNACIONPIN" to "PIN". Every other value becomes
-        ''' "VENTA"; that includes an empty string and also "ANU" or "ANULACION", which the reply
-        ''' side does recognise. Each result maps to itself, so running it again on every command
+        ''' to "RETIRO", "ANU" to "ANULACION", and "CAMBIOPIN" or "ASIGNACIONPIN" to "PIN". Every
+        ''' other value becomes "VENTA", including an empty string. Each result maps to itself, so running it again on every command
         ''' leaves the value unchanged. When Operacion was never set nothing happens, and no
         ''' OPERACION field is sent.
         ''' </summary>
@@ -1773,6 +1772,8 @@ Public Class TransActAPI_Tarjetas_v400
                         _Operacion = "DEPOSITO"
                     Case "RETIRO", "RET", "RETIRO"
                         _Operacion = "RETIRO"
+                    Case "ANULACION", "ANU"
+                        _Operacion = "ANULACION"
                     Case "PIN", "PIN", "CAMBIOPIN", "CAMBIOPIN", "ASIGNACIONPIN", "ASIGNACIONPIN"
                         _Operacion = "PIN"
                     Case Else
@@ -1874,7 +1875,7 @@ Public Class TransActAPI_Tarjetas_v400
             If objExt._TarjetaDocIdentidadSeteado Then objCore.SetCampo_String("DOCIDENTIDAD", objExt._TarjetaDocIdentidad, _ModificarTarjeta)
             ' Like CuotasObligarIngreso, this is sent only when True.
             If objExt._TarjetaPedirDocIdentidad Then objCore.SetCampo_Boolean("PEDIRDOCIDENTIDAD", objExt._TarjetaPedirDocIdentidad, False)
-            If objExt._TarjetaNroSeteado Then objCore.SetCampo_Long("PAN", objExt._TarjetaNro, _ModificarTarjeta)
+            If objExt._TarjetaNroSeteado Then objCore.SetCampo_String("PAN", objExt._TarjetaNro, _ModificarTarjeta)
             If objExt._TarjetaTitularSeteado Then objCore.SetCampo_String("TITULAR", objExt._TarjetaTitular, _ModificarTarjeta)
             If objExt._TarjetaVencimientoSeteado Then objCore.SetCampo_String("VENCIMIENTO", objExt._TarjetaVencimiento, _ModificarTarjeta)
             If objExt._TipoCuentaIdSeteado Then objCore.SetCampo_Integer("TIPOCUENTA", objExt._TipoCuentaId, _ModificarTarjeta)
@@ -2032,7 +2033,7 @@ Public Class TransActAPI_Tarjetas_v400
             End If
             Resp._RespTarjetaTitular = objCore.GetCampo_String("TITULAR")
             Resp._RespTarjetaVencimiento = objCore.GetCampo_String("VENCIMIENTO")
-            Resp._RespTarjetaDocIdentidad = objCore.GetCampo_Long("DOCIDENTIDAD")
+            Resp._RespTarjetaDocIdentidad = objCore.GetCampo_String("DOCIDENTIDAD")
 
             Resp._RespFacturaNro = objCore.GetCampo_Long("FACTURA")
             Resp._RespFacturaMonto = objCore.GetCampo_Long("MONTOFACTURA")
@@ -2158,9 +2159,9 @@ Public Class TransActAPI_Tarjetas_v400
 
         ''' <summary>
         ''' Resets the per-transaction fields and their Seteado flags, and replaces Extendida and
-        ''' Respuesta with fresh objects. PDVId, MontoTAP, MontoTAPOculto, T3NroDocOriginal and
-        ''' ApagarCtls are not touched here, and neither is DatosTarjeta. Values set on an earlier
-        ''' transaction are therefore sent or shown again until they are set anew.
+        ''' Respuesta with fresh objects. PDVId, MontoTAPOculto and ApagarCtls are not touched
+        ''' here, and neither is DatosTarjeta. Those values set on an earlier transaction are
+        ''' therefore sent or shown again until they are set anew.
         ''' </summary>
         Private Sub LimpiarTransaccion()
             _EmpCod = ""
@@ -2203,6 +2204,10 @@ Public Class TransActAPI_Tarjetas_v400
             _EmisorIdSeteado = False
             _TicketOriginal = 0
             _TicketOriginalSeteado = False
+            _MontoTAP = 0
+            _MontoTAPSeteado = False
+            _T3NroDocOriginal = ""
+            _T3NroDocOriginalSeteado = False
             _MultiTransaccion = False
             _MultiTransaccionSeteado = False
             ' atributos sin seteo previo

@@ -12,7 +12,8 @@ Public Class ActualizacionTests
         IO.Directory.CreateDirectory(Carpeta)
         Using Cnx As New TerminalTCP(), Clave As New RSACryptoServiceProvider(1024)
             Try
-                IO.File.WriteAllText(LlavePublica, PEMLlavePublica(Clave.ExportParameters(False)))
+                ' A line of text before the BEGIN line, as some tools write.
+                IO.File.WriteAllText(LlavePublica, "Clave de las actualizaciones" & vbLf & PEMLlavePublica(Clave.ExportParameters(False)))
                 EscribirPaquete(Carpeta, "PAQAPP_000200.zip", "PAQAPP_000200.zip", Clave)
                 EscribirPaquete(Carpeta, "PAQAPP_000300.zip", "OTRO.zip", Clave)
                 Assert.True(Cnx.Api.ActualizarAplicacion(Carpeta), Cnx.Api.MensajeError)

@@ -18,6 +18,14 @@ Public Class ConexionPOSTests
     End Sub
 
     <Fact>
+    Public Sub LecturaQueTerminaConElInicioDelSiguienteNoRetieneElMensajeCompleto()
+        Dim I As String = CnxPOSTCPDirecto.CnxTCPDirectoAlPOS.SEPARADOR_INICIO, F As String = CnxPOSTCPDirecto.CnxTCPDirectoAlPOS.SEPARADOR_FIN
+        Dim Formateador As New WelmeVo.Common.TCP.FormateadorMensajes.FMSeparaInicYSeparaFin(I, F)
+        Assert.Equal({"UNO"}, Formateador.UnParsingDatosRecibidos(I & "UNO" & F & I))
+        Assert.Equal({"DOS"}, Formateador.UnParsingDatosRecibidos("DOS" & F))
+    End Sub
+
+    <Fact>
     Public Sub TerminalQueNoRespondeVenceElTimeout()
         Using Cnx As New TerminalTCP()
             ' Accepts the connection and never answers.

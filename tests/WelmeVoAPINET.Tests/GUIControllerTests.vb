@@ -84,6 +84,26 @@ Public Class GUIControllerTests
     End Sub
 
     <Fact>
+    Public Sub MontoRequeridoRechazaCeroYUnoOpcionalSinMinimoLoAcepta()
+        Dim Requerido = Solicitud("KEY=MONTO", "TIPODATOS=MNT", "DESCRIPCION=MONTO", "MENSAJE=Ingrese el monto", "VALORPORDEFECTO=0",
+                                  "LARGOMIN=0", "LARGOMAX=0", "VALORDESDE=0", "VALORHASTA=0", "MASCARA=999999.99", "REQUERIDO=TRUE")
+        Dim Aviso As String = ""
+        Pedir(Of FrmCampoMonto)(Requerido, Sub(f)
+                                               f.btnSiguiente.PerformClick()
+                                               Aviso = f.lblError.Text
+                                               Teclear(f, "5")
+                                               f.btnSiguiente.PerformClick()
+                                           End Sub)
+        Assert.Equal("¡Este campo es obligatorio!", Aviso)
+        Assert.Equal(5L, Requerido.Valor)
+        Dim Opcional = Solicitud("KEY=PROPINA", "TIPODATOS=MNT", "DESCRIPCION=PROPINA", "MENSAJE=Ingrese la propina", "VALORPORDEFECTO=0",
+                                 "LARGOMIN=0", "LARGOMAX=0", "VALORDESDE=", "VALORHASTA=0", "MASCARA=999999.99", "REQUERIDO=FALSE")
+        Pedir(Of FrmCampoMonto)(Opcional, Sub(f) f.btnSiguiente.PerformClick())
+        Assert.False(Opcional.Cancelado)
+        Assert.Equal(0L, Opcional.Valor)
+    End Sub
+
+    <Fact>
     Public Sub NumeroTecleadoReemplazaAlDeDefecto()
         Dim Pedido = Solicitud("KEY=NROCELULAR", "TIPODATOS=NUM", "DESCRIPCION=CELULAR", "MENSAJE=Ingrese el celular", "VALORPORDEFECTO=99123456",
                                "LARGOMIN=8", "LARGOMAX=8", "VALORDESDE=1", "VALORHASTA=99999999", "MASCARA=999999999", "REQUERIDO=TRUE")

@@ -29,6 +29,8 @@ Public Class OperacionesTerminalTests
         _Cnx.Terminal.Pantalla = Pantalla
         Assert.True(_Cnx.Api.CancelarOperacion())
         Assert.Contains("OPERACION CANCELADA", Pantalla.ToString())
+        ' The core that the card facade builds for its cancel takes the terminal's CANRSP as done.
+        Assert.True(New WelmeVo.API.NET.Core.TransActOperaciones("4.0.0", 0, 0, "EMP1", "T0001", "PDV1", "127.0.0.1", _Cnx.Servidor.Puerto, 5, False, 0).CancelarOperacion())
     End Sub
 
     <Fact>

@@ -120,6 +120,16 @@ Public Class TarjetasEmulacionTests
     End Sub
 
     <Fact>
+    Public Sub SinImprimirEnElPDVLaConfirmacionYElEstadoDelCierreNoMuevenLaVenta()
+        For Each Comando As String In {"ATCRQC", "ACORQC"}
+            Dim Emulador As New CnxPOSEmulacion.CnxModoEmulacion(9, 0)
+            Emulador.EnviarDatosAlPOS("<INICMD>" & Comando & "<FINCMD><LRC>00006")
+            ' The next sale starts with the amount prompt.
+            Assert.Contains("<CAMPO>KEY<VALOR>MONTO<FS>", Emulador.EnviarDatosAlPOS("<INICMD>ATRRQC<FINCMD><LRC>00006"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ReversarTransaccionReversa()
         Dim Trn = Tarjetas().Transaccion
         Assert.True(Trn.ReversarTransaccion(TRNID_EMULADOR), Trn.Respuesta.MsgRespuesta)

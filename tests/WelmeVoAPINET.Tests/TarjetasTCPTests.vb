@@ -196,6 +196,53 @@ Public Class TarjetasTCPTests
     End Sub
 
     <Fact>
+    Public Sub ProcesarTransaccionEnviaLoPedidoYNadaDeLaTransaccionAnterior()
+        Dim Pedidos As New List(Of String)
+        Dim Espia As New Terminal.ServidorTCP(0, Function(m)
+                                                     Pedidos.Add(m)
+                                                     Return _Cnx.Terminal.Responder(m)
+                                                 End Function)
+        Espia.Iniciar()
+        Try
+            _Api.Configuracion.POSPuerto = Espia.Puerto
+            _Cnx.Terminal.TarjetaNro = TARJETA
+            With _Api.Transaccion
+                .Operacion = "ANU"
+                .MonedaISO = "0858"
+                .Monto = 1000
+                .MontoTAP = 500
+                .T3NroDocOriginal = "A-123"
+                .Extendida.Cuotas = 1
+                .Extendida.TarjetaTitular = "ANA LOPEZ"
+                .Extendida.TarjetaVencimento = "1230"
+                .Extendida.TarjetaNro = "4509790112684851234"
+                .Extendida.PlanVentaId = 123456789
+                .ProcesarTransaccion()
+                Assert.True(.Respuesta.Aprobada, .Respuesta.MsgRespuesta)
+                Assert.Equal("ANU", .Respuesta.DatosTransaccion.Operacion)
+                Assert.Equal(123456789, .Respuesta.DatosTransaccion.Extendida.PlanVentaId)
+            End With
+            Dim Venta As String = Pedidos.Last(Function(p) p.Contains("ATRRQC"))
+            For Each Campo As String In {"<OPERACION><VALOR>ANULACION<", "<PAN><VALOR>4509790112684851234<", "<MONTOTAP><VALOR>500<", "<T3NRODOCORIGINAL><VALOR>A-123<"}
+                Assert.Contains(Campo, Venta)
+            Next
+
+            With _Api.Transaccion
+                .NuevaTransaccion()
+                .EmpCod = "EMP1"
+                .TermCod = "T0001"
+                .Extendida.PlanVentaId = 1
+            End With
+            Vender(1000, "0858", _Api)
+            Venta = Pedidos.Last(Function(p) p.Contains("ATRRQC"))
+            Assert.DoesNotContain("<MONTOTAP>", Venta)
+            Assert.DoesNotContain("<T3NRODOCORIGINAL>", Venta)
+        Finally
+            Espia.Detener()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EscEnUnPedidoCancelaLaVenta()
         _Cnx.Terminal.TarjetaNro = TARJETA
         _Api.Configuracion.GUI.GUITipo = 0
@@ -248,6 +295,15 @@ Public Class TarjetasTCPTests
         Cierre = Fachada().CierreLote
         Assert.False(Cierre.ConsultarEstadoCierre("NO-ES-UN-TOKEN"))
         Assert.Equal("TOKEN DE CIERRE NO-ES-UN-TOKEN DESCONOCIDO", Cierre.Respuesta.Estado.Trim())
+    End Sub
+
+    <Fact>
+    Public Sub EstadoDeCierreConDatosVaciosSeCarga()
+        Dim Estado As New WelmeVo.API.NET.FPOS.MensajeRespCierreConsultarEstadoFPOS(Terminal.Trama.Armar("ACORSP", "CODRESP", 0, "MSGRESP", "CIERRE FINALIZADO", "FINALIZADO", "TRUE",
+                                                                                                       "CCORSPXML", "<CCORSPXML><DATOSCIERRE></DATOSCIERRE></CCORSPXML>"))
+        Dim Trn As New WelmeVo.API.NET.Core.Transaccion()
+        Estado.CargarRespuestaEnTransaccion(Trn)
+        Assert.True(Trn.GetCampo_Boolean("FINALIZADO"))
     End Sub
 
     <Fact>

@@ -213,12 +213,10 @@ Namespace CnxPOSEmulacion
             ' through, returns an empty string.
             Select Case _UltimoPaso
                 Case 0
-                    ' Set before the branch, so without point-of-sale printing the confirmation
-                    ' comes back at once but the counter stays at 1. The next confirmation or
-                    ' status query then takes the step-1 branch, and the next sale starts at the
-                    ' CVC notice instead of the amount prompt.
-                    _UltimoPaso = 1
+                    ' Without point-of-sale printing the confirmation comes back at once and the
+                    ' counter stays at 0.
                     If _ImprimirEnPDV Then
+                        _UltimoPaso = 1
                         res = MOCK_SimularRespuestaImprimirTransaccion()
                     Else
                         res = MOCK_SimularRespuestaConfirmarTransaccion()
@@ -260,10 +258,10 @@ Namespace CnxPOSEmulacion
             ' request.
             Select Case _UltimoPaso
                 Case 0
-                    ' Also left at 1 when there is no point-of-sale printing, as in the
+                    ' Also left at 0 when there is no point-of-sale printing, as in the
                     ' confirmation.
-                    _UltimoPaso = 1
                     If _ImprimirEnPDV Then
+                        _UltimoPaso = 1
                         res = MOCK_SimularRespuestaImprimirCierre()
                     Else
                         res = MOCK_SimularRespuestaConsultarEstadoCierre()
@@ -366,7 +364,7 @@ Namespace CnxPOSEmulacion
             Dim strMensaje = ""
 
             strMensaje = "<INICMD>ACARQC"
-            strMensaje += "<CAMPO>KEY<VALOR>CUOTAS<FS>"
+            strMensaje += "<CAMPO>KEY<VALOR>VENCIMIENTO<FS>"
             strMensaje += "<CAMPO>TIPODATOS<VALOR>FCH<FS>"
             strMensaje += "<CAMPO>DESCRIPCION<VALOR>VENCIMIENTO<FS>"
             strMensaje += "<CAMPO>MENSAJE<VALOR>Ingrese el Vencimiento (mm/yy)<FS>"
@@ -381,7 +379,7 @@ Namespace CnxPOSEmulacion
             strMensaje += "<CAMPO>SOLOLECTURA<VALOR>FALSE<FS>"
 
             strMensaje += "<FINCMD>"
-            strMensaje += "<LRC>00443"
+            strMensaje += "<LRC>00448"
             Return strMensaje
         End Function
 

@@ -711,8 +711,8 @@ Namespace Core
 
         ''' <summary>
         ''' The port comes from the user-scope environment variable, so it depends on the account
-        ''' running the process. Val reads leading digits only: "3000x" gives 3000 and "abc" gives
-        ''' 0. A value too large for Integer throws on assignment, is caught, and leaves 2986.
+        ''' running the process. Val reads leading digits only: "3000x" gives 3000 and "abc" keeps
+        ''' 2986. A value too large for Integer throws on assignment, is caught, and leaves 2986.
         ''' </summary>
         Private Function ObtenerPuertoDinamicoDeBridge() As Integer
             Dim PuertoTCP As Integer = 2986
@@ -721,8 +721,8 @@ Namespace Core
                 'El puerto de Bridge esta coordinado con el setup desde el OCX para determinar la instalación de N-Bridges..
                 'y definir un puerto TCP no estandar para el caso que tenga multiples instalaciones de Bridge en paralelo...
                 Dim PuertoTCPDinamico As String = Environment.GetEnvironmentVariable(VARIABLE_ENTORNO_PUERTODINAMICO_BRIDGE, EnvironmentVariableTarget.User)
-                ' Trim of Nothing is "", so an unset variable keeps the default.
-                If Trim(PuertoTCPDinamico) <> "" Then PuertoTCP = Val(PuertoTCPDinamico)
+                ' Val of Nothing is 0, so an unset or non-numeric variable keeps the default.
+                If Val(PuertoTCPDinamico) > 0 Then PuertoTCP = Val(PuertoTCPDinamico)
             Catch ex As Exception
                 'Deja el puerto default
             End Try
@@ -736,7 +736,7 @@ Namespace Core
                 'El puerto de Bridge esta coordinado con el setup desde el OCX para determinar la instalación de N-Bridges..
                 'y definir un puerto TCP no estandar para el caso que tenga multiples instalaciones de Bridge en paralelo...
                 Dim PuertoTCPDinamico As String = Environment.GetEnvironmentVariable(VARIABLE_ENTORNO_PUERTODINAMICO_IMPRESION, EnvironmentVariableTarget.User)
-                If Trim(PuertoTCPDinamico) <> "" Then PuertoTCP = Val(PuertoTCPDinamico)
+                If Val(PuertoTCPDinamico) > 0 Then PuertoTCP = Val(PuertoTCPDinamico)
             Catch ex As Exception
                 'Deja el puerto default
             End Try
@@ -816,7 +816,7 @@ Namespace Core
             End If
 
             'Invoca al GUI para que se informe el avance...(el GUI verifica que configuración genera o no el reporte...)
-            If IsNothing(_objGUI) = True Then Return
+            If IsNothing(_objGUI) = True OrElse IsNothing(objReporte) Then Return
 
             objReporte.PosicionX = _GUIPosicionX
             objReporte.PosicionY = _GUIPosicionY

@@ -186,9 +186,8 @@ Namespace Core
             If IsNothing(objValor) Then
                 Return 0
             Else
-                ' The 8-character limit keeps values inside Integer range: "99999999" passes,
-                ' "123456789" throws, and "-9999999" is the lowest negative that fits.
-                If Not IsNumeric(objValor) OrElse Len(objValor.ToString) > 8 Then
+                ' Numeric values outside Integer range throw, e.g. "2147483648".
+                If Not IsNumeric(objValor) OrElse CDbl(objValor) > Integer.MaxValue OrElse CDbl(objValor) < Integer.MinValue Then
                     Throw New Exception("Campo " & Campo & " no es del tipo Integer!")
                 Else
                     Return objValor

@@ -104,9 +104,10 @@ Namespace Core
             Dim ret As Integer = 2986
             Try
                 ' Reads only the current user's variable, not the process or machine one. Val
-                ' keeps the leading digits, so "3000x" gives 3000; an unset variable keeps 2986.
+                ' keeps the leading digits, so "3000x" gives 3000; an unset or non-numeric
+                ' variable keeps 2986.
                 Dim PuertoTCPDinamico As String = Environment.GetEnvironmentVariable(VARIABLE_ENTORNO_PUERTODINAMICO_BRIDGE, EnvironmentVariableTarget.User)
-                If Trim(PuertoTCPDinamico) <> "" Then ret = Val(PuertoTCPDinamico)
+                If Val(PuertoTCPDinamico) > 0 Then ret = Val(PuertoTCPDinamico)
             Catch ex As Exception
             End Try
             Return ret
@@ -332,7 +333,9 @@ Namespace Core
 
                     ''5. Esperar el reinicio del POS
                     ''6. Esperar por las REQ que nos indiquen que el POS esta listo
-                    Me.EsperarPorActualizacionCompletada(pkt.Fichero.Length, VersionPosRESULT)
+                    If Not Me.EsperarPorActualizacionCompletada(pkt.Fichero.Length, VersionPosRESULT) Then
+                        Throw New Exception("NO SE PUEDE OBTENER LA VERSION DE LA APLICACION EN EL DISPOSITIVO")
+                    End If
 
                     ''7. Borrar el fichero y el sgn usados
                     If pkt.Parche Then

@@ -502,9 +502,9 @@ Public Class FPOS
 
     ''' <summary>
     ''' The order of the checks matters. An error reply always throws its own exception first. When
-    ''' the caller expects RespuestaOPCancelar, the PC itself asked to cancel, so any other reply
-    ''' ends as PosException code 1. A cancel coming from the terminal is also code 1. Any other
-    ''' type mismatch is code 2.
+    ''' the caller expects RespuestaOPCancelar, the PC itself asked to cancel, so the cancel reply
+    ''' passes and any other reply ends as PosException code 1. A cancel coming from the terminal
+    ''' is also code 1. Any other type mismatch is code 2.
     ''' </summary>
     Private Sub ValidarErrorDeOperaciones(ByVal objMensajeRecibidoDesdeFPOS As absMensajeRecibidoDesdeFPOS,
                                           ByVal tipoMensajeEsperado As absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS)
@@ -515,7 +515,7 @@ Public Class FPOS
             objMensajeErrorFPOS.LanzarExceptionConError()
 
         ElseIf tipoMensajeEsperado = absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaOPCancelar Then
-            Throw New PosException("OPERACION CANCELADA DESDE EL PC", 1)
+            If objMensajeRecibidoDesdeFPOS.TipoMensajeRecibido <> tipoMensajeEsperado Then Throw New PosException("OPERACION CANCELADA DESDE EL PC", 1)
         ElseIf objMensajeRecibidoDesdeFPOS.TipoMensajeRecibido = absMensajeRecibidoDesdeFPOS.TipoMensajeRecibidoDesdePOS.RespuestaOPCancelar Then
             Throw New PosException("OPERACION CANCELADA", 1)
 

@@ -45,7 +45,7 @@ Namespace FPOS
 		End Sub
 
 		''' <summary>
-		''' Returns the input unchanged if either tag is missing.
+		''' Returns the input unchanged if either tag is missing or the tags hold nothing.
 		''' </summary>
 		Private Function DescomprimirDatosCierre(ByVal datos As String) As String
 			Dim idx As Integer = datos.IndexOf("<DATOSCIERRE>") + Len("<DATOSCIERRE>")
@@ -54,7 +54,7 @@ Namespace FPOS
 			' IndexOf gives -1 when the opening tag is absent. With the 13-character tag that
 			' makes idx -1 + 13 = 12, which is below 13.
 			If idx < Len("<DATOSCIERRE>") Then Return datos
-			If idxEnd < 0 Then Return datos
+			If idxEnd <= idx Then Return datos
 			Return datos.Replace(datos.Substring(idx, idxEnd - idx), _StringCompressor.Decompress(datos.Substring(idx, idxEnd - idx)))
 		End Function
 	End Class

@@ -69,7 +69,14 @@ Namespace FPOS
                 data.Position = 0
                 'Extraemos el byteArray del MemoryStream
                 Using gz As New GZipStream(data, CompressionMode.Decompress)
-                    gz.Read(buffer, 0, buffer.Length)
+                    ' One Read may return less than asked, so it reads until the buffer is full or
+                    ' the stream ends.
+                    Dim leidos As Integer = 0
+                    Dim n As Integer
+                    Do
+                        n = gz.Read(buffer, leidos, buffer.Length - leidos)
+                        leidos += n
+                    Loop While n > 0 AndAlso leidos < buffer.Length
                 End Using
                 'Convertimos a String..FieuuuQno!!!!!!! :D
                 Return System.Text.Encoding.Unicode.GetString(buffer, 0, buffer.Length)

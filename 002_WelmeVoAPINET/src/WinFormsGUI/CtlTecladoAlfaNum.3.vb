@@ -397,7 +397,7 @@ Partial Class CtlTecladoAlfaNum
         pbPUNTO.Image = My.Resources.Resources.btnTouchNegro
     End Sub
 
-    Private Sub lblGUION_MouseUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblGUION.MouseUp
+    Private Sub lblGUION_MouseUp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblGUION.MouseUp, pbGUION.MouseUp
         pbGUION.Image = My.Resources.Resources.btnTouchNegro
     End Sub
 

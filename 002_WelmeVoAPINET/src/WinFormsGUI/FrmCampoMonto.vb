@@ -135,8 +135,8 @@ Public Class FrmCampoMonto
         If objSolicitud.WFCampoMensaje.IndexOf(Environment.NewLine) > -1 Then
             ' The first line of the message goes to lblMensaje and the second to lblMensaje2. A
             ' single-line message leaves lblMensaje empty.
-            lblMensaje.Text = objSolicitud.WFCampoMensaje.Split(CChar(Environment.NewLine))(0)
-            lblMensaje2.Text = objSolicitud.WFCampoMensaje.Split(CChar(Environment.NewLine))(1) & ":"
+            lblMensaje.Text = objSolicitud.WFCampoMensaje.Split({Environment.NewLine}, StringSplitOptions.None)(0)
+            lblMensaje2.Text = objSolicitud.WFCampoMensaje.Split({Environment.NewLine}, StringSplitOptions.None)(1) & ":"
         Else
             lblMensaje.Text = ""
             lblMensaje2.Text = objSolicitud.WFCampoMensaje & ":"
@@ -234,7 +234,7 @@ Public Class FrmCampoMonto
     Private Sub Siguiente()
         Try
             'Validar Y si es requerido
-            If Val(strMonto) = 0 And objSolicitud.WFCampoValorDesde > 0 Then
+            If Val(strMonto) = 0 Then
                 If objSolicitud.WFCampoRequerido Then
                     Throw New Exception("¡Este campo es obligatorio!")
                 End If

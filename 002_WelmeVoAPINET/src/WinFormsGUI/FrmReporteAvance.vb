@@ -43,6 +43,14 @@ Public Class FrmReporteAvance
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The timer is not one of the form's components, so it is released here; otherwise it would
+    ''' keep ticking on the closed form.
+    ''' </summary>
+    Private Sub FrmReporteAvance_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        tmrFocus.Dispose()
+    End Sub
+
     ''' <summary>Evento disparado al presionar &lt;ESC&gt; en caso de deber cancelar lo que se está realizando.
     ''' </summary>
     ''' <history>    18/07/2007  Creado

@@ -102,12 +102,14 @@ Namespace Global.WelmeVo.Common.Cryptography
                 Dim RSAparams As New RSAParameters()
                 RSAparams.Modulus = MODULUS
                 RSAparams.Exponent = E
-                RSAparams.D = D
-                RSAparams.P = P
-                RSAparams.Q = Q
-                RSAparams.DP = DP
-                RSAparams.DQ = DQ
-                RSAparams.InverseQ = IQ
+                ' The provider wants D as long as the modulus and the other parts half as long,
+                ' so a component that lost its leading zero bytes is padded back.
+                RSAparams.D = RellenarConCeros(D, MODULUS.Length)
+                RSAparams.P = RellenarConCeros(P, MODULUS.Length \ 2)
+                RSAparams.Q = RellenarConCeros(Q, MODULUS.Length \ 2)
+                RSAparams.DP = RellenarConCeros(DP, MODULUS.Length \ 2)
+                RSAparams.DQ = RellenarConCeros(DQ, MODULUS.Length \ 2)
+                RSAparams.InverseQ = RellenarConCeros(IQ, MODULUS.Length \ 2)
                 RSA.ImportParameters(RSAparams)
                 Return RSA
             Catch ex As Exception
@@ -118,6 +120,13 @@ Namespace Global.WelmeVo.Common.Cryptography
             End Try
 
 
+        End Function
+
+        Private Shared Function RellenarConCeros(ByVal Dato As Byte(), ByVal Largo As Integer) As Byte()
+            If Dato.Length >= Largo Then Return Dato
+            Dim Relleno(Largo - 1) As Byte
+            Array.Copy(Dato, 0, Relleno, Largo - Dato.Length, Dato.Length)
+            Return Relleno
         End Function
 
         ''' <summary>
@@ -234,7 +243,7 @@ Namespace Global.WelmeVo.Common.Cryptography
         ''' </summary>
         Private Function GetPem(ByVal type As String, ByVal data As Byte()) As Byte()
             Dim pem As String = System.Text.Encoding.UTF8.GetString(data)
-            Dim beginHeader As String = String.Format("-----BEGIN {0}-----\n", type)
+            Dim beginHeader As String = String.Format("-----BEGIN {0}-----", type)
             Dim endFooter As String = String.Format("-----END {0}-----", type)
             Dim beginIdx As Integer = pem.IndexOf(beginHeader) + beginHeader.Length
             Dim endIdx As Integer = pem.IndexOf(endFooter, beginIdx)

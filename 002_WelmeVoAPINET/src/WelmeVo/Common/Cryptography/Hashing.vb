@@ -23,40 +23,40 @@ Namespace Global.WelmeVo.Common.Cryptography
         End Sub
 
         ''' <summary>
-        ''' Key and data are encoded as ASCII, where characters above 127 become '?'. HashData
-        ''' instead uses the ANSI code page, so the two can see different bytes for the same text.
+        ''' Key and data are encoded in the ANSI code page, as in HashData, and the digest bytes
+        ''' are written as hex directly.
         ''' </summary>
         Public Function HMACData(ByVal PlainData As String, ByVal PlainPassword As String) As String
 
             Dim _Helper As New Helper
 
-            Dim ByteConverter As New System.Text.ASCIIEncoding()
+            Dim ByteConverter As System.Text.Encoding = System.Text.Encoding.GetEncoding(System.Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
 
             Select Case _FuncionHash
                 Case FuncionesHash.MD5
                     Dim hmac As New HMACMD5(ByteConverter.GetBytes(PlainPassword))
                     Dim ByteHash As Byte() = hmac.ComputeHash(ByteConverter.GetBytes(PlainData))
-                    Return _Helper.ASCIIToHEX(_Helper.GetStringFromBytes(ByteHash))
+                    Return _Helper.ByteArrayToHexString(ByteHash)
 
                 Case FuncionesHash.SHA1
                     Dim hmac As New HMACSHA1(ByteConverter.GetBytes(PlainPassword))
                     Dim ByteHash As Byte() = hmac.ComputeHash(ByteConverter.GetBytes(PlainData))
-                    Return _Helper.ASCIIToHEX(_Helper.GetStringFromBytes(ByteHash))
+                    Return _Helper.ByteArrayToHexString(ByteHash)
 
                 Case FuncionesHash.SHA_256
                     Dim hmac As New HMACSHA256(ByteConverter.GetBytes(PlainPassword))
                     Dim ByteHash As Byte() = hmac.ComputeHash(ByteConverter.GetBytes(PlainData))
-                    Return _Helper.ASCIIToHEX(_Helper.GetStringFromBytes(ByteHash))
+                    Return _Helper.ByteArrayToHexString(ByteHash)
 
                 Case FuncionesHash.SHA_384
                     Dim hmac As New HMACSHA384(ByteConverter.GetBytes(PlainPassword))
                     Dim ByteHash As Byte() = hmac.ComputeHash(ByteConverter.GetBytes(PlainData))
-                    Return _Helper.ASCIIToHEX(_Helper.GetStringFromBytes(ByteHash))
+                    Return _Helper.ByteArrayToHexString(ByteHash)
 
                 Case FuncionesHash.SHA_512
                     Dim hmac As New HMACSHA512(ByteConverter.GetBytes(PlainPassword))
                     Dim ByteHash As Byte() = hmac.ComputeHash(ByteConverter.GetBytes(PlainData))
-                    Return _Helper.ASCIIToHEX(_Helper.GetStringFromBytes(ByteHash))
+                    Return _Helper.ByteArrayToHexString(ByteHash)
 
                 ' Any value outside the enum yields "".
                 Case Else

@@ -54,7 +54,9 @@ Namespace Global.WelmeVo.Common.TCP.FormateadorMensajes
 
             ' Putting the end separator in front, and the start separator at the back when the
             ' data ends complete, leaves every message between end+start pairs. With start "<" and
-            ' end ">", "<a><b>" becomes "><a><b><" and splits into "a" and "b".
+            ' end ">", "<a><b>" becomes "><a><b><" and splits into "a" and "b". Empty pieces are
+            ' kept so that a read ending in "><" carries an empty last piece, not the complete
+            ' message before it.
             strDatos = _SeparadorFinMensaje & strDatos
             If Right(strDatos, Len(_SeparadorFinMensaje)) = _SeparadorFinMensaje Then
                 strDatos += _SeparadorInicioMensaje
@@ -65,7 +67,7 @@ Namespace Global.WelmeVo.Common.TCP.FormateadorMensajes
             End If
 
             Dim separadores() As String = {(_SeparadorFinMensaje & _SeparadorInicioMensaje)}
-            Dim partes() As String = strDatos.Split(separadores, StringSplitOptions.RemoveEmptyEntries)
+            Dim partes() As String = strDatos.Split(separadores, StringSplitOptions.None)
 
             Dim contador As Integer = 1
             For Each parte In partes
