@@ -31,11 +31,10 @@ Public Class FPOS
     Private Event evtImprimir As IPOS.IPOS.ImprimirEventHandler Implements IPOS.IPOS.Imprimir
 
     ''' <summary>
-    ''' One upload chunk: its base64 text and the SHA-1 hex of that text, held in the field named
-    ''' sha256.
+    ''' One upload chunk: its base64 text and the SHA-1 hex of that text.
     ''' </summary>
     Private Structure ArchivoParte
-        Public Property sha256 As String
+        Public Property sha1 As String
         Public Property parteBase64 As String
     End Structure
 
@@ -648,7 +647,7 @@ Public Class FPOS
         While i <= totalPartes
 
             textoParteEnviar = partesArchivos.ElementAt(i - 1).parteBase64
-            shaPartes = partesArchivos.ElementAt(i - 1).sha256
+            shaPartes = partesArchivos.ElementAt(i - 1).sha1
 
             Dim objMensaje = New MensajeOpDescargarImagenFPOS(_APIVER, NomImagen, totalPartes, SHA,
                                                               shaPartes, LargoDatoEnviar, i, textoParteEnviar)
@@ -1018,8 +1017,8 @@ Public Class FPOS
 #Region "Operaciones POS Privadas"
     ''' <summary>
     ''' Splits the bytes into consecutive chunks of largoParte, the last one holding the remainder.
-    ''' Each chunk carries its own SHA-1 hex in the field named sha256. A largoParte of 0 makes the
-    ''' Mod throw DivideByZeroException.
+    ''' Each chunk carries its own SHA-1 hex. A largoParte of 0 makes the Mod throw
+    ''' DivideByZeroException.
     ''' </summary>
     Private Function DividirArchivoEnPartesBase64(ByVal bytes As Byte(), ByVal largoParte As Integer) As List(Of ArchivoParte)
         Dim muestraPartes = New List(Of ArchivoParte)
@@ -1044,14 +1043,14 @@ Public Class FPOS
                 Dim b = Enumerable.ToArray(Enumerable.Take(Enumerable.Skip(bytes, (j - 1) * largoParte), largoUltima))
                 Dim Str = GetStringFromBytes(b)
                 muestraPartes.Add(New ArchivoParte With {
-                              .sha256 = CalcularSHA1DeBase64(b),
+                              .sha1 = CalcularSHA1DeBase64(b),
                               .parteBase64 = Str
                               })
             Else
                 Dim b = Enumerable.ToArray(Enumerable.Take(Enumerable.Skip(bytes, (j - 1) * largoParte), largoParte))
                 Dim s = GetStringFromBytes(b)
                 muestraPartes.Add(New ArchivoParte With {
-                                  .sha256 = CalcularSHA1DeBase64(b),
+                                  .sha1 = CalcularSHA1DeBase64(b),
                                   .parteBase64 = s
                                   })
             End If
@@ -1077,10 +1076,10 @@ Public Class FPOS
 
     Private Function CalcularSHA1DeBase64(ByVal bytes As Byte()) As String
 
-        Dim sha256 As System.Security.Cryptography.SHA1
+        Dim sha1 As System.Security.Cryptography.SHA1
 
-        sha256 = System.Security.Cryptography.SHA1.Create()
-        Dim hash As Byte() = sha256.ComputeHash(bytes)
+        sha1 = System.Security.Cryptography.SHA1.Create()
+        Dim hash As Byte() = sha1.ComputeHash(bytes)
 
         Return GetStringFromHash(hash)
     End Function
