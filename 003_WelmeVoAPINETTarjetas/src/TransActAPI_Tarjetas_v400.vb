@@ -9,7 +9,7 @@ Imports WelmeVo.API.NET.Core
 Public Class TransActAPI_Tarjetas_v400
     Implements ITransActAPI_Tarjetas_v400
 
-#Region "ATRIBUTOS PROIPIEDADES"
+#Region "ATRIBUTOS PROPIEDADES"
 
     ''' <summary>
     ''' RECURSO QUE PROHIBE QUE LOS COMANDOS SE PISEN ENTRE SI. NO SE PUEDE REALIZAR UN NUEVO COMANDO HASTA TANTO ESTO NO SE LIBERE.
@@ -80,7 +80,7 @@ Public Class TransActAPI_Tarjetas_v400
 
     End Sub
 
-#Region "IMPLEMENTACION DE LA INTERFAZ ITransActAPI_Tarjetas_v4007"
+#Region "IMPLEMENTACION DE LA INTERFAZ ITransActAPI_Tarjetas_v400"
 
 
     Property Configuracion As ITransActAPI_Tarjetas_v400.IConfiguracion Implements ITransActAPI_Tarjetas_v400.Configuracion
@@ -216,7 +216,7 @@ Public Class TransActAPI_Tarjetas_v400
 
 #End Region
 
-#Region "IMPLEMENTACION DE LA INTERFAZ ITransActAPI_Tarjetas_v4007.ITransaccion"
+#Region "IMPLEMENTACION DE LA INTERFAZ ITransActAPI_Tarjetas_v400.ITransaccion"
 
         Property Extendida As ITransActAPI_Tarjetas_v400.ITransaccion.IExtendida Implements ITransActAPI_Tarjetas_v400.ITransaccion.Extendida
 
@@ -1370,7 +1370,7 @@ Public Class TransActAPI_Tarjetas_v400
             End Try
         End Function
 
-        '   ITransActAPI_Tarjetas_v4007.ITransaccion.NuevaTransaccion
+        '   ITransActAPI_Tarjetas_v400.ITransaccion.NuevaTransaccion
         Public Sub NuevaTransaccion() Implements ITransActAPI_Tarjetas_v400.ITransaccion.NuevaTransaccion
             ' The only way to clear the processed and confirmed marks, so it must be called before
             ' each new operation on the same object. It does not talk to the device, does not wait
@@ -1382,7 +1382,7 @@ Public Class TransActAPI_Tarjetas_v400
             WelmeVo.API.NET.Core.Tarjetas.EscribirTraza("API REGRESA DESDE -- ITransActAPI_Tarjetas_v400.ITransaccion.NuevaTransaccion")
         End Sub
 
-        '   ITransActAPI_Tarjetas_v4007.ITransaccion.CargarDatosTarjeta
+        '   ITransActAPI_Tarjetas_v400.ITransaccion.CargarDatosTarjeta
         Public Function CargarDatosTarjeta() As Boolean Implements ITransActAPI_Tarjetas_v400.ITransaccion.CargarDatosTarjeta
             ' Reads the card before processing and fills DatosTarjeta. It sets neither _Procesada
             ' nor _Confirmada, so it can be repeated until the transaction is processed or
@@ -1425,7 +1425,7 @@ Public Class TransActAPI_Tarjetas_v400
             End Try
         End Function
 
-        '   ITransActAPI_Tarjetas_v4007.ITransaccion.ProcesarTransaccion
+        '   ITransActAPI_Tarjetas_v400.ITransaccion.ProcesarTransaccion
         Public Sub ProcesarTransaccion() Implements ITransActAPI_Tarjetas_v400.ITransaccion.ProcesarTransaccion
             ' Runs the transaction on the device. It returns nothing: the outcome, approved or
             ' not, and any error text are read from Respuesta afterwards. Errors never escape,
@@ -1473,7 +1473,7 @@ Public Class TransActAPI_Tarjetas_v400
             WelmeVo.API.NET.Core.Tarjetas.EscribirTraza("API REGRESA DESDE -- ITransActAPI_Tarjetas_v400.ITransaccion.ProcesarTransaccion ")
         End Sub
 
-        '   ITransActAPI_Tarjetas_v4007.ITransaccion.ConfirmarTransaccion
+        '   ITransActAPI_Tarjetas_v400.ITransaccion.ConfirmarTransaccion
         Public Function ConfirmarTransaccion(ByVal TransaccionId As Double) As Boolean Implements ITransActAPI_Tarjetas_v400.ITransaccion.ConfirmarTransaccion
             ' Confirms the transaction with the given id. Unlike the other commands, its device
             ' call does not wait the minimum interval and does not stamp the time; it only pauses
@@ -1584,7 +1584,7 @@ Public Class TransActAPI_Tarjetas_v400
 
         End Function
 
-        '   ITransActAPI_Tarjetas_v4007.ITransaccion.ReversarTransaccion
+        '   ITransActAPI_Tarjetas_v400.ITransaccion.ReversarTransaccion
         Public Function ReversarTransaccion(ByVal TransaccionId As Double) As Boolean Implements ITransActAPI_Tarjetas_v400.ITransaccion.ReversarTransaccion
             ' Reverses the transaction with the given id, trying the device up to three times. The
             ' minimum interval is waited once, before the first attempt. After each failed attempt
@@ -1640,7 +1640,7 @@ Public Class TransActAPI_Tarjetas_v400
             End Try
         End Function
 
-        '   ITransActAPI_Tarjetas_v4007.ITransaccion.CancelarOperacion
+        '   ITransActAPI_Tarjetas_v400.ITransaccion.CancelarOperacion
         Public Sub CancelarOperacion() Implements ITransActAPI_Tarjetas_v400.ITransaccion.CancelarOperacion
             ' Asks the device to cancel the operation in progress through a separate
             ' TransActOperaciones object. That object is built from the current configuration and
