@@ -620,7 +620,7 @@ Public Class FPOS
         Return True
     End Function
 
-    Public Function DescargarImagen(ByVal NomImagen As String, ByVal ImagenBase64 As String, ByRef Resutaldo As String) As Boolean _
+    Public Function DescargarImagen(ByVal NomImagen As String, ByVal ImagenBase64 As String, ByRef Resultado As String) As Boolean _
         Implements IPOS.IPOS.DescargarImagen
         ' Parts are 5 × 1024 = 5120 bytes of base64 text. For example, 12000 characters give parts
         ' of 5120, 5120 and 1760. LargoDatoEnviar is the length of the whole base64 text, not of
@@ -664,7 +664,7 @@ Public Class FPOS
 
             i += 1
         End While
-        Resutaldo = "IMAGEN DESCARGADA OK"
+        Resultado = "IMAGEN DESCARGADA OK"
         Return True
     End Function
 
