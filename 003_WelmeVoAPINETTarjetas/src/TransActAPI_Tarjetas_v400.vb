@@ -3273,7 +3273,7 @@ Public Class TransActAPI_Tarjetas_v400
 
             Dim Resp As New TransActAPI_Tarjetas_v400.TarjetasCierreLote.TarjetasCierreLoteRespuesta.TarjetasCierreLoteRespuestaDatosCierreLote.TarjetasCierreLoteRespuestaDatosCierreLoteExtendida
 
-            Resp._RespCierreFechaHora = CDate(DatosCierre.GetCampo_DateTime("FCHHORA"))
+            Resp._RespCierreFechaHora = DatosCierre.GetCampo_DateTime("FCHHORA")
             Resp._RespEmpresaRUT = DatosCierre.GetCampo_String("EMPRUT")
             Resp._RespEmpresaNombre = DatosCierre.GetCampo_String("EMPNOM")
             Resp._RespSucursalNombre = DatosCierre.GetCampo_String("SUCNOM")
