@@ -383,10 +383,10 @@ Namespace Core
             'esperar 1 minuto por cada megabyte de archivo
             Threading.Thread.Sleep(milisEspera)
 
-            ' En el ciclo, bolNoListo determina el tiempo maximo a esperar por la finalización del proceso
-            Dim bolNoListo As Boolean = False
+            ' En el ciclo, bolListo determina el tiempo maximo a esperar por la finalización del proceso
+            Dim bolListo As Boolean = False
 
-            While Not bolNoListo
+            While Not bolListo
 
                 Try
 
@@ -396,7 +396,7 @@ Namespace Core
                     Dim vSN As String = String.Empty
                     Dim vDispositivo As String = String.Empty
                     Me.GetVersiones(vSO, vApp, vSN, vDispositivo)
-                    bolNoListo = True
+                    bolListo = True
                     VersionPos = vApp
 
                 Catch ex As Exception
@@ -424,7 +424,7 @@ Namespace Core
 
             End While
 
-            Return bolNoListo
+            Return bolListo
 
         End Function
 
