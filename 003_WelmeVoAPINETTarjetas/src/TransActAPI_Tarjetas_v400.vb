@@ -1661,7 +1661,6 @@ Public Class TransActAPI_Tarjetas_v400
                 Dim POSSegsTimeout As Integer = _cfg.POSSegsTimeout
                 Dim ModoEmulacion As Boolean = _cfg.ModoEmulacion
                 Dim GUIPermiteCancelar As Integer = _cfg.GUI.PermiteCancelar
-                Dim GUI_GUITipo As Integer = _cfg.GUI.GUITipo
                 Dim VersionCodigo As String = Trim(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion).Replace(",", ".")
 
                 Dim objOp As New TransActOperaciones(VersionCodigo, POSTipo, POSTipoCnx, EmpCod, TermCod, PDVId, POSDireccionIP, POSPuerto, POSSegsTimeout, ModoEmulacion, GUIPermiteCancelar)
@@ -3799,7 +3798,6 @@ Public Class TransActAPI_Tarjetas_v400
                 Dim POSSegsTimeout As Integer = _cfg.POSSegsTimeout
                 Dim ModoEmulacion As Boolean = _cfg.ModoEmulacion
                 Dim GUIPermiteCancelar As Integer = _cfg.GUI.PermiteCancelar
-                Dim GUI_GUITipo As Integer = _cfg.GUI.GUITipo
                 Dim VersionCodigo As String = Trim(System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion).Replace(",", ".")
 
                 Dim objOp As New TransActOperaciones(VersionCodigo, POSTipo, POSTipoCnx, EmpCod, TermCod, PDVId, POSDireccionIP, POSPuerto, POSSegsTimeout, ModoEmulacion, GUIPermiteCancelar)
