@@ -555,7 +555,7 @@ Namespace Core
 
             'Al unir estos dos indicadores, independientemente de los ESTADOs del Concentrador y por config, 
             'fuerza a que se muestre y se le pueda presionar ESC por el usuario, como requerimiento E11-S12,MCR1106x
-            Dim PermiteEscPresionarEnPedirCampo As Boolean = ((PermiteCancelarPedirCampo <> 0) And PosTipoCnx = 0)
+            Dim PermiteEscPresionarEnPedirCampo As Boolean = ((PermiteCancelarPedirCampo <> 0) And PosTipoCnx = IConexionPOS.IConexionPOS.TipoCnxPOS.TIPO_CNXPOS_TCPDIRECTO)
 
             ' Unlike the other -1 fields, -1 here is treated as 0 (keep on top) instead of reading
             ' config.

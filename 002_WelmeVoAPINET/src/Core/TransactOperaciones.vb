@@ -129,7 +129,7 @@ Namespace Core
                 'Si el preconfigurada la emulacion...
                 If ModoEmulacion Then
                     'Tipo de conexion emulacion:
-                    TipoCnxPOS = 9
+                    TipoCnxPOS = IConexionPOS.IConexionPOS.TipoCnxPOS.TIPO_CNXPOS_EMULACION
                 End If
 
                 'Construir la Conexion a POS
@@ -161,7 +161,7 @@ Namespace Core
                     Return New CnxPOSTCPDirecto.CnxTCPDirectoAlPOS()
 
                 Case IConexionPOS.IConexionPOS.TipoCnxPOS.TIPO_CNXPOS_EMULACION
-                    Return New CnxPOSEmulacion.CnxModoEmulacion(9, 0)
+                    Return New CnxPOSEmulacion.CnxModoEmulacion(IImpresion.IImpresion.TipoImpresion.TIPO_IMPRESION_NOIMPRIMIR, 0)
 
                 Case IConexionPOS.IConexionPOS.TipoCnxPOS.TIPO_CNXPOS_USBBRIGE
                     Return New CnxPOSBridgeUSB.CnxConBridgeUSB()
