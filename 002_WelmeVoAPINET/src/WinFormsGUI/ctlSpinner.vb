@@ -135,7 +135,7 @@ Public Class ctlSpinner
                 dgvMultiSelectArriba.Location = New Point(35, 57)
             Else
                 dgvMultiSelectArriba.Height = 130
-                dgvMultiSelectArriba.Location = New Point(35, FUENTE_TAMANIO_MEDIANO)
+                dgvMultiSelectArriba.Location = New Point(35, 18)
             End If
         End If
     End Sub
