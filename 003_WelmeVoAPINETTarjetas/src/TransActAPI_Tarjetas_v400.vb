@@ -2074,8 +2074,8 @@ Public Class TransActAPI_Tarjetas_v400
         ''' giving 19 and 29 giving 22. Unknown ids give 0. The keys must stay identical to those in
         ''' ObtenerProcesadorNombrePorAdqId, or the fallback id and fallback name will disagree.
         ''' </summary>
-        Private Function ObtenerProcesadorIdPorAdqId(_RespTarjetaId As Integer) As Integer
-            Select Case _RespTarjetaId
+        Private Function ObtenerProcesadorIdPorAdqId(AdqId As Integer) As Integer
+            Select Case AdqId
                 Case 1, 3, 15, 17, 20, 21
                     Return 1 'FIRST DATA
                 Case 2
@@ -2117,8 +2117,8 @@ Public Class TransActAPI_Tarjetas_v400
         ''' Name counterpart of ObtenerProcesadorIdPorAdqId, used only when the core sends no
         ''' PROCNOM. Unknown ids give "". Add any new ADQID to both tables.
         ''' </summary>
-        Private Function ObtenerProcesadorNombrePorAdqId(_RespTarjetaId As Integer) As String
-            Select Case _RespTarjetaId
+        Private Function ObtenerProcesadorNombrePorAdqId(AdqId As Integer) As String
+            Select Case AdqId
                 Case 1, 3, 15, 17, 20, 21
                     Return "FIRST DATA"
                 Case 2
