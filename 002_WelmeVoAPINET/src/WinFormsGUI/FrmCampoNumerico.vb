@@ -107,7 +107,7 @@ Public Class FrmCampoNumerico
 
         ' This runs after every key, including Back. The shown value is zero-padded to the mask
         ' length, so with a mask length of 6, "42" shows as "000042".
-        txtValor.Text = strNumero.PadLeft(CInt(Me.objSolicitud.WFCampoMascara.Length), CChar("0"))
+        txtValor.Text = strNumero.PadLeft(Me.objSolicitud.WFCampoMascara.Length, CChar("0"))
 
     End Sub
     Private Sub btnAnterior_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAnterior.GotFocus
@@ -164,7 +164,7 @@ Public Class FrmCampoNumerico
 
     End Sub
     Private Sub CargarNumeroPorDefecto()
-        txtValor.Text = "0".PadLeft(CInt(Me.objSolicitud.WFCampoMascara.Length), CChar("0"))
+        txtValor.Text = "0".PadLeft(Me.objSolicitud.WFCampoMascara.Length, CChar("0"))
         ' A non-numeric default leaves the padded zeros shown and strNumero empty.
         If strNumero.Length = LARGO_MAX_PERMITIDO Or Not IsNumeric(Me.objSolicitud.ValorPorDefecto) Then Exit Sub
 
@@ -178,7 +178,7 @@ Public Class FrmCampoNumerico
             txtValor.Text = ""
         Else
             strNumero = Trim(Me.objSolicitud.ValorPorDefecto)
-            txtValor.Text = strNumero.PadLeft(CInt(Me.objSolicitud.WFCampoMascara.Length), CChar("0"))
+            txtValor.Text = strNumero.PadLeft(Me.objSolicitud.WFCampoMascara.Length, CChar("0"))
         End If
     End Sub
     Private Sub limpiarMonto()
