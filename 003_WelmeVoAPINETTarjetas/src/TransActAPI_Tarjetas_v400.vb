@@ -1763,17 +1763,17 @@ Public Class TransActAPI_Tarjetas_v400
         Private Sub SeteoOperacion()
             If _OperacionSeteado Then
                 Select Case _Operacion
-                    Case "DEVOLUCION", "DEV", "DEVOLUCION"
+                    Case "DEVOLUCION", "DEV"
                         _Operacion = "DEVOLUCION"
-                    Case "CONSULTASALDO", "CON", "CONSULTASALDO"
+                    Case "CONSULTASALDO", "CON"
                         _Operacion = "CONSULTASALDO"
-                    Case "DEPOSITO", "DEP", "DEPOSITO"
+                    Case "DEPOSITO", "DEP"
                         _Operacion = "DEPOSITO"
-                    Case "RETIRO", "RET", "RETIRO"
+                    Case "RETIRO", "RET"
                         _Operacion = "RETIRO"
                     Case "ANULACION", "ANU"
                         _Operacion = "ANULACION"
-                    Case "PIN", "PIN", "CAMBIOPIN", "CAMBIOPIN", "ASIGNACIONPIN", "ASIGNACIONPIN"
+                    Case "PIN", "CAMBIOPIN", "ASIGNACIONPIN"
                         _Operacion = "PIN"
                     Case Else
                         _Operacion = "VENTA"
