@@ -213,24 +213,24 @@ Public Class FrmCampoNumerico
 
             ' A value of zero, such as "000", fails a required field unless leading zeros are
             ' allowed.
-            If (Val(strNumero) = 0 AndAlso Me.objsolicitud.WFCampoRequerido) And Not _PermiteCerosIzquierda Then
+            If (Val(strNumero) = 0 AndAlso Me.objSolicitud.WFCampoRequerido) And Not _PermiteCerosIzquierda Then
                 Throw New Exception("¡Este campo es obligatorio!")
             End If
 
-            If Me.objsolicitud.WFCampoLargoMin > 0 AndAlso _
-                Me.objsolicitud.WFCampoLargoMin > strNumero.Length Then
-                Throw New Exception("Dato ingresado debe tener un largo minimo de " & CType(Me.objsolicitud.WFCampoLargoMin, String) & ".")
+            If Me.objSolicitud.WFCampoLargoMin > 0 AndAlso _
+                Me.objSolicitud.WFCampoLargoMin > strNumero.Length Then
+                Throw New Exception("Dato ingresado debe tener un largo minimo de " & CType(Me.objSolicitud.WFCampoLargoMin, String) & ".")
             End If
 
             ' A bound of zero is treated as no bound.
-            If Val(Me.objsolicitud.WFCampoValorDesde) <> 0 AndAlso _
-                Val(Me.objsolicitud.WFCampoValorDesde) > Val(strNumero) Then
-                Throw New Exception("Dato ingresado no supera el minimo permitido. Desde: " & Me.objsolicitud.WFCampoValorDesde)
+            If Val(Me.objSolicitud.WFCampoValorDesde) <> 0 AndAlso _
+                Val(Me.objSolicitud.WFCampoValorDesde) > Val(strNumero) Then
+                Throw New Exception("Dato ingresado no supera el minimo permitido. Desde: " & Me.objSolicitud.WFCampoValorDesde)
             End If
 
-            If Val(Me.objsolicitud.WFCampoValorHasta) <> 0 AndAlso _
-                Val(Me.objsolicitud.WFCampoValorHasta) < Val(strNumero) Then
-                Throw New Exception("Dato ingresado supera el maximo permitido. Hasta: " & Me.objsolicitud.WFCampoValorHasta)
+            If Val(Me.objSolicitud.WFCampoValorHasta) <> 0 AndAlso _
+                Val(Me.objSolicitud.WFCampoValorHasta) < Val(strNumero) Then
+                Throw New Exception("Dato ingresado supera el maximo permitido. Hasta: " & Me.objSolicitud.WFCampoValorHasta)
             End If
 
             Me.objSolicitud.Valor = Trim(strNumero)
