@@ -169,7 +169,7 @@ Namespace FPOS
             Dim strTRNRSPXML As String = Me.ObtenerValorCampo(camposMsgRESP, "TRNRSPXML")
             ' The transaction XML is loaded into the same transaction only after the four direct
             ' fields have been set.
-            Me.CargarTransaccionByXML(objTrn, strTRNRSPXML, "CMBRSPXML")
+            CargarTransaccionByXML(objTrn, strTRNRSPXML, "CMBRSPXML")
 
         End Sub
     End Class
