@@ -219,7 +219,6 @@ Public Class TransActAPI_Operaciones_v400
         Try
             LimpiarError()
             ConstruirTransactOperaciones()
-            Dim Version As String = ""
 
             Return _objTransact.ActivarBridge()
         Catch ex As TransactApiException
@@ -744,8 +743,7 @@ Public Class TransActAPI_Operaciones_v400
             Dim Params As String = String.Empty
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Dim Resultado As Boolean = _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OSesId, Params)
-            Return Resultado
+            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OSesId, Params)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
@@ -974,8 +972,7 @@ Public Class TransActAPI_Operaciones_v400
             Dim Params As String = String.Empty
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Dim Resultado As Boolean = _objTransact.ProcesarComandoSTM(Comando, Params, OSecCod, ONroMiFare)
-            Return Resultado
+            Return _objTransact.ProcesarComandoSTM(Comando, Params, OSecCod, ONroMiFare)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
