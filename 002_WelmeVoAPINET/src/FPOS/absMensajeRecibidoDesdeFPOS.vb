@@ -411,14 +411,14 @@ Namespace FPOS
             ' 37 are kept.
             strMsgAControlar = Left$(Msg, Len(Msg) - (Len(INICIO_ELEMENTO & SUFIJO_MENSAJE & FIN_ELEMENTO & INICIO_ELEMENTO & CAMPO_LRC & FIN_ELEMENTO) + LARGO_LRC))
 
-            Dim NickMsg As String
+            Dim CuerpoMsg As String
             ' The first 8 characters are dropped by position and never compared with "<INICMD>".
             ' In the example this leaves the 29-character body "APIRSP<CAMPO>ID<VALOR>100<FS>",
             ' which matches 00029.
-            NickMsg = strMsgAControlar.Substring(Len(INICIO_ELEMENTO & PREFIJO_MENSAJE & FIN_ELEMENTO), Len(strMsgAControlar) - Len(INICIO_ELEMENTO & PREFIJO_MENSAJE & FIN_ELEMENTO))
-            If Len(NickMsg) <> LargoMsg Then Throw New Exception("Error de comprabcion de LRC de respuesta. Largo en LRC: " & LargoMsg & " , Largo real: " & Len(NickMsg))
+            CuerpoMsg = strMsgAControlar.Substring(Len(INICIO_ELEMENTO & PREFIJO_MENSAJE & FIN_ELEMENTO), Len(strMsgAControlar) - Len(INICIO_ELEMENTO & PREFIJO_MENSAJE & FIN_ELEMENTO))
+            If Len(CuerpoMsg) <> LargoMsg Then Throw New Exception("Error de comprabcion de LRC de respuesta. Largo en LRC: " & LargoMsg & " , Largo real: " & Len(CuerpoMsg))
 
-            Return NickMsg
+            Return CuerpoMsg
         End Function
 
 #End Region
