@@ -266,9 +266,9 @@ Public Class TransActAPI_Operaciones_v400
             Dim strComps() As String = strVersionFromFile.Split(".")
             Version = "00.00.00"
             If (strComps.Length = 4) Then
-                Version = strComps(1).ToString().Trim().PadLeft(2, "0") & "." & _
-                          strComps(2).ToString().Trim().PadLeft(2, "0") & "." & _
-                          strComps(3).ToString().Trim().PadLeft(2, "0")
+                Version = strComps(1).Trim().PadLeft(2, "0") & "." & _
+                          strComps(2).Trim().PadLeft(2, "0") & "." & _
+                          strComps(3).Trim().PadLeft(2, "0")
             End If
             Return True
         Catch ex As Exception
