@@ -573,7 +573,7 @@ Public Class TransActAPI_Operaciones_v400
     ''' </summary>
     Public Function DSIniciar() As Boolean Implements ITransActAPI_Operaciones_v400.DSIniciar
         Try
-            Dim RetIgv As String = ""
+            Dim ODato As String = ""
 
             LimpiarError()
 
@@ -583,7 +583,7 @@ Public Class TransActAPI_Operaciones_v400
             Dim CodResp As Integer = 0
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Return _objTransact.ProcesarComandoSTM(Comando, Parametros, CodResp, RetIgv)
+            Return _objTransact.ProcesarComandoSTM(Comando, Parametros, CodResp, ODato)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
@@ -598,7 +598,7 @@ Public Class TransActAPI_Operaciones_v400
 
     Public Function DSFinalizar() As Boolean Implements ITransActAPI_Operaciones_v400.DSFinalizar
         Try
-            Dim RetIgv As String = ""
+            Dim ODato As String = ""
 
             LimpiarError()
 
@@ -608,7 +608,7 @@ Public Class TransActAPI_Operaciones_v400
             Dim CodResp As Integer = 0
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Return _objTransact.ProcesarComandoSTM(Comando, Parametros, CodResp, RetIgv)
+            Return _objTransact.ProcesarComandoSTM(Comando, Parametros, CodResp, ODato)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
@@ -740,10 +740,10 @@ Public Class TransActAPI_Operaciones_v400
 
             ConstruirTransactOperaciones()
             Const Comando As String = "STMCAS"
-            Dim Params As String = String.Empty
+            Dim ODato As String = String.Empty
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OSesId, Params)
+            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OSesId, ODato)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
@@ -770,10 +770,10 @@ Public Class TransActAPI_Operaciones_v400
             ConstruirTransactOperaciones()
 
             Const Comando As String = "STMCTX"
-            Dim Parametros As String = String.Empty
+            Dim ODato As String = String.Empty
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OConfId, Parametros)
+            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OConfId, ODato)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
@@ -1115,10 +1115,10 @@ Public Class TransActAPI_Operaciones_v400
 
             ConstruirTransactOperaciones()
             Const Comando As String = "STMREP"
-            Dim Params As String = String.Empty
+            Dim ODato As String = String.Empty
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OSecCod, Params)
+            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, OSecCod, ODato)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
@@ -1144,10 +1144,10 @@ Public Class TransActAPI_Operaciones_v400
 
             ConstruirTransactOperaciones()
             Const Comando As String = "STMTST"
-            Dim PagoA As Integer = 0
+            Dim CodResp As Integer = 0
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, PagoA, OSecPaq)
+            Return _objTransact.ProcesarComandoSTM(Comando, ISecPaq, CodResp, OSecPaq)
         Catch ex As TransactApiException
             RegistrarError(ex.Codigo, ex.Message)
             Return False
