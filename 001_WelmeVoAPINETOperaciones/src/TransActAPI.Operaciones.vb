@@ -1399,17 +1399,17 @@ Public Class TransActAPI_Operaciones_v400
             LimpiarError()
 
             ConstruirTransactOperaciones()
-            ' The read uses a fixed 15-second timeout and fixed track and image arguments,
-            ' which callers cannot change.
+            ' The read uses a fixed 15-second timeout and fixed encryption type and certificate
+            ' arguments, which callers cannot change.
             Dim SecsTimeout As Integer = 15
-            Dim CantidadPistas As Integer = 5
-            Dim IIMGImagenOpcional As String = "LEEBANRSA.PEM"
+            Dim TipoEncPP As Integer = 5
+            Dim NomCertificado As String = "LEEBANRSA.PEM"
             Dim OBin As String = String.Empty
             Dim OTrack1 As String = String.Empty
             Dim OTrack2 As String = String.Empty
 
             EsperarIntervaloMinimoEntreLlamadas()
-            Dim Res As Boolean = _objTransact.LeerBanda(CantidadPistas, IIMGImagenOpcional, SecsTimeout, OBin, OTrack1, OTrack2)
+            Dim Res As Boolean = _objTransact.LeerBanda(TipoEncPP, NomCertificado, SecsTimeout, OBin, OTrack1, OTrack2)
             If (Res) Then
                 DatoTarjeta.Banda = OBin
                 DatoTarjeta.Track1 = OTrack1
